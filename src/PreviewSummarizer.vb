@@ -26,7 +26,7 @@ Public Class PreviewSummarizer
             Dim noteValue, noteOctave, noteName, currentPreviewRegistryPath As String
             Dim currentMidiTime As Long
             ' Get the current preview note, if there is one
-            currentPreviewRegistryPath = My.Computer.Registry.GetValue("HKEY_CURRENT_USER\Software\Jalrinia_Ltd\ShowTime\", "currentPreviewRegistryPath", "")
+            currentPreviewRegistryPath = My.Computer.Registry.GetValue("HKEY_CURRENT_USER\Software\Jalrinia_Ltd\ShowTime\", "activeMidiDevicePath", "")
 
             'Get the value for the current note
             noteValue = msg.Pitch.NotePreferringSharps().ToString

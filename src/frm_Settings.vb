@@ -89,8 +89,7 @@ Public Class frm_Settings
 
                 'Get the Registry path
                 RegistryPath = "HKEY_CURRENT_USER\Software\Jalrinia_Ltd\ShowTime\" & activeMidiDevice & "\"
-                ' Registry value names are case-insensitive, so "blackOut" here reads the value
-                ' that Save writes as "blackout".
+                ' Save writes "blackOut" with this same case, which Mono's registry needs.
                 nextSec = My.Computer.Registry.GetValue(RegistryPath, "nextSection", "")
                 previousSec = My.Computer.Registry.GetValue(RegistryPath, "previousSection", "")
                 nextSong = My.Computer.Registry.GetValue(RegistryPath, "nextSong", "")
@@ -156,8 +155,8 @@ Public Class frm_Settings
             Dim nextSection As String = My.Computer.Registry.GetValue(RegistryPath, "nextSection", Nothing)
             Dim previousSection As String = My.Computer.Registry.GetValue(RegistryPath, "previousSection", Nothing)
             nextSong = My.Computer.Registry.GetValue(RegistryPath, "nextSong", Nothing)
-            ' Same value as "blackOut" in Load, because value names are case-insensitive.
-            blackOut = My.Computer.Registry.GetValue(RegistryPath, "blackout", Nothing)
+            ' Same value name as in Load and Save: Mono's registry matches value names by case.
+            blackOut = My.Computer.Registry.GetValue(RegistryPath, "blackOut", Nothing)
 
             ' Set text box values
             txt_NextSection.Text = nextSection
@@ -394,6 +393,8 @@ Public Class frm_Settings
         ' The root values point Load at the per-device subkey written just below.
         My.Computer.Registry.SetValue(RegistryPath, "useMidi", useMidi)
         My.Computer.Registry.SetValue(RegistryPath, "activeMidiDevice", deviceName)
+        ' The show and the song preview open the device by this index from the root key.
+        My.Computer.Registry.SetValue(RegistryPath, "deviceId", deviceId)
         ' Stores the full per-device key path, for example the root path followed by "Keyboard\"
         ' for a device named Keyboard.
         My.Computer.Registry.SetValue(RegistryPath, "activeMidiDevicePath", RegistryPath & deviceName.ToString & "\")
@@ -409,7 +410,7 @@ Public Class frm_Settings
         My.Computer.Registry.SetValue(RegistryPath, "nextSection", nextSection)
         My.Computer.Registry.SetValue(RegistryPath, "previousSection", previousSection)
         My.Computer.Registry.SetValue(RegistryPath, "nextSong", nextSong)
-        My.Computer.Registry.SetValue(RegistryPath, "blackout", blackout)
+        My.Computer.Registry.SetValue(RegistryPath, "blackOut", blackout)
 
 
         Me.Close()

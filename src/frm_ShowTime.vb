@@ -481,6 +481,7 @@ Public Class frm_ShowTime
             Me.btn_StartStopShow.Text = "Stop Show"
             Me.btn_BlackOut.Enabled = True
             Me.btn_NextSection.Enabled = True
+            Me.btn_PreviousSection.Enabled = True
             ' With only one song there is nothing to move to, so Next Song stays disabled.
             If Me.dgrid_Songs.RowCount > 1 Then
                 Me.btn_NextSong.Enabled = True
@@ -852,15 +853,31 @@ Public Class frm_ShowTime
         Dim selectedSectionsCount As Integer = Me.dgrid_Sections.Rows.GetRowCount(DataGridViewElementStates.Selected)
         Dim selectedRowIndex As Integer = 0
         If selectedSectionsCount > 0 Then
-            selectedRowIndex = Me.dgrid_Sections.SelectedCells(selectedSectionsCount).RowIndex
-
+            selectedRowIndex = Me.dgrid_Sections.SelectedCells(selectedSectionsCount - 1).RowIndex
+            ' The section before the current one is played; the first stays the first.
+            selectedRowIndex = Math.Max(selectedRowIndex - 1, 0)
         End If
-        Dim sectionName As Object = Me.dgrid_Sections.Item(1, selectedRowIndex).Value
-        Dim sectionFile As String = Me.dgrid_Sections.Item(2, selectedRowIndex).Value
-        Dim sectionRepeat As String = Me.dgrid_Sections.Item(3, selectedRowIndex).Value
+        Me.dgrid_Sections.ClearSelection()
+        Me.dgrid_Sections.Rows(selectedRowIndex).Selected = True
+        Me.dgrid_Sections.CurrentCell = Me.dgrid_Sections.Rows.Item(selectedRowIndex).Cells(0)
+        Dim sectionName As Object = Me.dgrid_Sections.Item(0, selectedRowIndex).Value
+        Dim sectionFile As String = Me.dgrid_Sections.Item(1, selectedRowIndex).Value
+        Dim sectionRepeat As String = Me.dgrid_Sections.Item(2, selectedRowIndex).Value
         Dim sectionReverse As String = Me.dgrid_Sections.Item(4, selectedRowIndex).Value
-
-
+        If sectionFile.Contains(".wav") Then
+            My.Computer.Audio.Play(sectionFile)
+        End If
+        If sectionFile.Contains(".chb") Then
+            ' The same options as playSequence: repeat adds 2 and reverse adds 4.
+            Dim options As Integer = 0
+            If sectionRepeat.Equals("True") Then
+                options = options + 2
+            End If
+            If sectionReverse.Equals("True") Then
+                options = options + 4
+            End If
+            playLightingSequence(sectionFile, options)
+        End If
     End Sub
 
     ''' <summary>

@@ -1,0 +1,133 @@
+Imports System.IO
+Imports Microsoft.Win32
+Imports WindowsApplication1
+
+''' <summary>
+''' What every test starts from: no ShowTime registry key and no Songs or Setlists folder, two MIDI
+''' stand-in devices ("Keys" and "Pads"), and standard output captured, where the FreeStyler
+''' stand-in writes. Each modal window (message box, file dialog, About box) is answered from the
+''' test's own thread: by the actions queued with OnNextDialog, else by its OK, Yes, Save or Open
+''' button. The program's own windows are opened as a user opens them, from the main window.
+''' </summary>
+<Collection("ShowTime")>
+Public MustInherit Class ShowTimeTest
+    Implements IDisposable
+
+    Protected Const RootKey As String = "HKEY_CURRENT_USER\Software\Jalrinia_Ltd\ShowTime\"
+    Protected ReadOnly Media As String = Path.Combine(Path.GetTempPath(), "showtime-" & Guid.NewGuid().ToString("N"))
+    Protected ReadOnly MidiFolder As String = Path.Combine(Media, "midi")
+    ''' <summary>The text of every message box, in the order they were shown.</summary>
+    Protected ReadOnly Messages As New List(Of String)
+    Private ReadOnly output As New StringWriter
+    Private ReadOnly standardOutput As TextWriter = Console.Out
+    Private ReadOnly dialogActions As New Queue(Of Action(Of Form))
+    Private ReadOnly dialogsSeen As New HashSet(Of Form)
+    Private WithEvents dialogWatcher As Timer
+
+    Protected Sub New()
+        Registry.CurrentUser.DeleteSubKeyTree("Software\Jalrinia_Ltd\ShowTime", False)
+        For Each folder As String In {"Songs", "Setlists"}
+            Dim programFolder As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, folder)
+            If Directory.Exists(programFolder) Then Directory.Delete(programFolder, True)
+        Next
+        Directory.CreateDirectory(MidiFolder)
+        File.WriteAllBytes(Path.Combine(MidiFolder, "Keys"), {})
+        File.WriteAllBytes(Path.Combine(MidiFolder, "Pads"), {})
+        Environment.SetEnvironmentVariable("MIDI_INPUT_DIR", MidiFolder)
+        Console.SetOut(output)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If dialogWatcher IsNot Nothing Then dialogWatcher.Dispose()
+        For Each device As Midi.InputDevice In Midi.InputDevice.InstalledDevices
+            device.StopReceiving()
+            device.Close()
+            device.RemoveAllEventHandlers()
+        Next
+        For Each form As Form In Application.OpenForms.Cast(Of Form)().ToArray()
+            form.Dispose()
+        Next
+        Console.SetOut(standardOutput)
+        Directory.Delete(Media, True)
+    End Sub
+
+    ''' <summary>Opens the main window as My.MyApplication does; its Load sets up the folders.</summary>
+    Protected Function StartProgram() As frm_MainForm
+        dialogWatcher = New Timer With {.Interval = 50, .Enabled = True}
+        Dim main As New frm_MainForm
+        main.Show()
+        Pump()
+        Return main
+    End Function
+
+    ''' <summary>Clicks a button that opens a window of type T and returns that window.</summary>
+    Protected Function Open(Of T As Form)(ByVal opener As Action) As T
+        opener()
+        Pump()
+        Return Application.OpenForms.OfType(Of T)().Last()
+    End Function
+
+    ''' <summary>Runs the window's messages until the condition holds, or for a moment.</summary>
+    Protected Sub Pump(Optional ByVal condition As Func(Of Boolean) = Nothing, Optional ByVal milliseconds As Integer = 300)
+        Dim deadline As Date = Date.Now.AddMilliseconds(If(condition Is Nothing, milliseconds, 5000))
+        Do
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Loop Until Date.Now > deadline OrElse (condition IsNot Nothing AndAlso condition())
+    End Sub
+
+    Protected Sub OnNextDialog(ByVal action As Action(Of Form))
+        dialogActions.Enqueue(action)
+    End Sub
+
+    Protected Sub Answer(ByVal button As String)
+        OnNextDialog(Sub(dialog) ClickButton(dialog, button))
+    End Sub
+
+    Private Sub dialogWatcher_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles dialogWatcher.Tick
+        For Each dialog As Form In Application.OpenForms.Cast(Of Form)().ToArray()
+            If dialog.Modal AndAlso dialog.Visible AndAlso dialogsSeen.Add(dialog) Then
+                Dim text As Reflection.FieldInfo = dialog.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                If text IsNot Nothing Then Messages.Add(CStr(text.GetValue(dialog)))
+                If dialogActions.Count > 0 Then
+                    dialogActions.Dequeue()(dialog)
+                Else
+                    For Each button As String In {"OK", "Yes", "Save", "Open"}
+                        If ClickButton(dialog, button) Then Exit For
+                    Next
+                End If
+            End If
+        Next
+    End Sub
+
+    Protected Shared Function ClickButton(ByVal parent As Control, ByVal text As String) As Boolean
+        For Each child As Control In parent.Controls
+            If TypeOf child Is Button AndAlso child.Text.Replace("&", "") = text Then
+                DirectCast(child, Button).PerformClick()
+                Return True
+            End If
+            If ClickButton(child, text) Then Return True
+        Next
+        Return False
+    End Function
+
+    ''' <summary>The lines the FreeStyler stand-in has written so far.</summary>
+    Protected Function FreeStylerLines() As String()
+        Return output.ToString().Split({Environment.NewLine}, StringSplitOptions.RemoveEmptyEntries).Where(Function(line) line.StartsWith("FreeStyler ")).ToArray()
+    End Function
+
+    ''' <summary>Plays a note on a MIDI stand-in device: a raw note-on appended to its file.</summary>
+    Protected Sub PlayNote(ByVal device As String, ByVal note As Byte)
+        Using stream As New FileStream(Path.Combine(MidiFolder, device), FileMode.Append)
+            stream.Write({&H90, note, &H64}, 0, 3)
+        End Using
+    End Sub
+
+    ''' <summary>An empty section file (a chase or a sound) in the test's own folder.</summary>
+    Protected Function MediaFile(ByVal name As String) As String
+        Dim file As String = Path.Combine(Media, name)
+        IO.File.WriteAllBytes(file, {})
+        Return file
+    End Function
+
+End Class
