@@ -130,4 +130,101 @@ Public MustInherit Class ShowTimeTest
         Return file
     End Function
 
+    Protected ReadOnly Property SongFolder As String
+        Get
+            Return Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Songs")
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Writes a .sng file as Save Song does. A section is its file name, followed by the words
+    ''' repeat, parallel or reverse for the boxes ticked; its file is made in the test's folder.
+    ''' </summary>
+    Protected Function WriteSong(ByVal title As String, ParamArray sections As String()) As String
+        Dim song = <Song>
+                       <title><%= title %></title>
+                       <Creator>ShowTime 0.1</Creator>
+                       <Sections>
+                           <%= From section In sections Let words = section.Split(" "c) Select
+                               <Sequence>
+                                   <name><%= words(0) %></name>
+                                   <file><%= MediaFile(words(0)) %></file>
+                                   <repeat><%= words.Contains("repeat").ToString() %></repeat>
+                                   <parallel><%= words.Contains("parallel").ToString() %></parallel>
+                                   <reverse><%= words.Contains("reverse").ToString() %></reverse>
+                               </Sequence> %>
+                       </Sections>
+                   </Song>
+        Dim songFile As String = Path.Combine(SongFolder, title & ".sng")
+        Directory.CreateDirectory(SongFolder)
+        song.Save(songFile)
+        Return songFile
+    End Function
+
+    ''' <summary>Clicks a control the way the mouse does, raising its Click event.</summary>
+    Protected Shared Sub ClickOn(ByVal control As Control)
+        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(control, {EventArgs.Empty})
+    End Sub
+
+    ''' <summary>Clicks a row of a grid: it becomes the current row, then the grid is clicked.</summary>
+    Protected Shared Sub ClickRow(ByVal grid As DataGridView, ByVal row As Integer)
+        grid.CurrentCell = grid.Rows(row).Cells(0)
+        ClickOn(grid)
+    End Sub
+
+    Protected ReadOnly Property SetlistFolder As String
+        Get
+            Return Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Setlists")
+        End Get
+    End Property
+
+    ''' <summary>Writes a .set file as Save Setlist does, with the songs' titles and files.</summary>
+    Protected Function WriteSetlist(ByVal title As String, ParamArray songFiles As String()) As String
+        Dim setlist = <Setlist>
+                          <title><%= title %></title>
+                          <Creator>ShowTime 0.1</Creator>
+                          <Songs>
+                              <%= From songFile In songFiles Select
+                                  <Song>
+                                      <name><%= Path.GetFileNameWithoutExtension(songFile) %></name>
+                                      <file><%= songFile %></file>
+                                  </Song> %>
+                          </Songs>
+                      </Setlist>
+        Dim setlistFile As String = Path.Combine(SetlistFolder, title & ".set")
+        Directory.CreateDirectory(SetlistFolder)
+        setlist.Save(setlistFile)
+        Return setlistFile
+    End Function
+
+    Protected Const NextSectionNote As Byte = 60
+    Protected Const PreviousSectionNote As Byte = 62
+    Protected Const NextSongNote As Byte = 64
+    Protected Const BlackoutNote As Byte = 65
+
+    ''' <summary>
+    ''' In Settings, turns MIDI on, selects the second device ("Pads"), learns the four notes above
+    ''' from it and saves them.
+    ''' </summary>
+    Protected Sub SaveMidiSettings(ByVal main As frm_MainForm)
+        Dim settings As frm_Settings = Open(Of frm_Settings)(AddressOf main.SettingsToolStripMenuItem.PerformClick)
+        ClickOn(settings.chkbox_midi)
+        settings.combo_MidiDevices.SelectedIndex = 1
+        settings.btn_SelectDevice.PerformClick()
+        Learn(settings.btn_NextSectionListen, settings.btn_NextSectionStop, settings.txt_NextSection, NextSectionNote)
+        Learn(settings.btn_PreviousSectionListen, settings.btn_PreviousSectionStop, settings.txt_PreviousSection, PreviousSectionNote)
+        Learn(settings.btn_NextSongListen, settings.btn_NextSongStop, settings.txt_NextSong, NextSongNote)
+        Learn(settings.btn_BlackOutListen, settings.btn_BlackOutStop, settings.txt_Blackout, BlackoutNote)
+        settings.btn_Save.PerformClick()
+    End Sub
+
+    ''' <summary>Listen, a note on "Pads" until the box shows it, then Stop.</summary>
+    Protected Sub Learn(ByVal listen As Button, ByVal [stop] As Button, ByVal box As TextBox, ByVal note As Byte)
+        Dim before As String = box.Text
+        listen.PerformClick()
+        PlayNote("Pads", note)
+        Pump(Function() box.Text <> before)
+        [stop].PerformClick()
+    End Sub
+
 End Class

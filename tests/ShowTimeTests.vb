@@ -1,0 +1,184 @@
+Imports System.IO
+Imports WindowsApplication1
+
+Public Class ShowTimeTests
+    Inherits ShowTimeTest
+
+    Private main As frm_MainForm
+
+    Private Function OpenShowTime() As frm_ShowTime
+        If main Is Nothing Then main = StartProgram()
+        Return Open(Of frm_ShowTime)(AddressOf main.Button1.PerformClick)
+    End Function
+
+    ''' <summary>Opens Show Time, uses the only set list and starts the show.</summary>
+    Private Function StartShow() As frm_ShowTime
+        Dim show As frm_ShowTime = OpenShowTime()
+        show.combo_SetLists.SelectedIndex = 0
+        show.btn_UseSetlist.PerformClick()
+        show.btn_StartStopShow.PerformClick()
+        Return show
+    End Function
+
+    Private Shared Function Column(ByVal grid As DataGridView, ByVal index As Integer) As String()
+        Return grid.Rows.Cast(Of DataGridViewRow)().Select(Function(row) CStr(row.Cells(index).Value)).ToArray()
+    End Function
+
+    Private Shared Function SelectedRows(ByVal grid As DataGridView) As Integer()
+        Return grid.SelectedRows.Cast(Of DataGridViewRow)().Select(Function(row) row.Index).OrderBy(Function(index) index).ToArray()
+    End Function
+
+    ''' <summary>The chases FreeStyler was given, as slot and file name, from the line after the mark.</summary>
+    Private Function ChasesSent(Optional ByVal from As Integer = 0) As String()
+        Return FreeStylerLines().Skip(from).Where(Function(line) line.StartsWith("FreeStyler message 5 ")).Select(Function(line) line.Substring(21, 2) & Path.GetFileName(line.Substring(23))).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub OpenListsTheSetListsAndWarnsThatFreeStylerIsNotRunning()
+        WriteSetlist("Summer")
+        WriteSetlist("Autumn")
+
+        Dim show As frm_ShowTime = OpenShowTime()
+
+        Assert.Equal({"Autumn", "Summer"}, show.combo_SetLists.Items.Cast(Of String)())
+        Assert.StartsWith("FreeStyler doesn't appear to be running.", Messages.Single())
+        Assert.False(show.btn_StartStopShow.Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub UseSetlistListsTheSongsWithTheFirstSongsSections()
+        WriteSetlist("Summer", WriteSong("Opener", "a.chb", "b.wav parallel"), WriteSong("Closer", "z.chb"))
+        Dim show As frm_ShowTime = OpenShowTime()
+        show.combo_SetLists.SelectedIndex = 0
+        Messages.Clear()
+
+        show.btn_UseSetlist.PerformClick()
+
+        Assert.Equal(3, Messages.Count)
+        Assert.StartsWith("If you're controlling FreeStyler using a MIDI device", Messages(0))
+        Assert.StartsWith("No MIDI devices found.", Messages(1))
+        Assert.StartsWith("If this setlist uses cues that run in parallel", Messages(2))
+        Assert.Equal({"Opener", "Closer"}, Column(show.dgrid_Songs, 0))
+        Assert.Equal({"a.chb", "    b.wav"}, Column(show.dgrid_Sections, 0).Select(Function(name) name.Replace("        ", "    ")))
+        Assert.True(show.btn_StartStopShow.Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub UseSetlistReportsAMissingSectionFileAndLoadsNoSongs()
+        WriteSetlist("Summer", WriteSong("Opener", "a.chb", "b.chb"))
+        File.Delete(Path.Combine(Media, "b.chb"))
+        Dim show As frm_ShowTime = OpenShowTime()
+        show.combo_SetLists.SelectedIndex = 0
+
+        show.btn_UseSetlist.PerformClick()
+
+        Assert.Contains("Sequence file '" & Path.Combine(Media, "b.chb") & "' is missing", Messages)
+        Assert.Equal(0, show.dgrid_Songs.RowCount)
+        Assert.False(show.btn_StartStopShow.Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub StartShowOpensTheSavedDeviceAndStopShowClosesIt()
+        WriteSetlist("Summer", WriteSong("Opener", "a.chb"))
+        main = StartProgram()
+        SaveMidiSettings(main)
+        Dim pads As Midi.InputDevice = Midi.InputDevice.InstalledDevices(1)
+
+        Dim show As frm_ShowTime = StartShow()
+
+        Assert.True(pads.IsOpen AndAlso pads.IsReceiving)
+        Assert.Equal("FreeStyler command 525 255", FreeStylerLines().Last())
+        Assert.Equal("Stop Show", show.btn_StartStopShow.Text)
+        Assert.True(show.btn_NextSection.Enabled AndAlso show.btn_PreviousSection.Enabled AndAlso show.btn_BlackOut.Enabled)
+        show.btn_StartStopShow.PerformClick()
+        Assert.False(pads.IsOpen OrElse pads.IsReceiving)
+        Assert.False(show.btn_NextSection.Enabled OrElse show.btn_PreviousSection.Enabled OrElse show.btn_BlackOut.Enabled)
+        Assert.Equal("Start Show", show.btn_StartStopShow.Text)
+    End Sub
+
+    <Fact>
+    Public Sub NextSectionPlaysEachSectionOrParallelRunThenTheNextSong()
+        WriteSetlist("Summer", WriteSong("Opener", "a.chb", "b.chb parallel", "c.chb parallel repeat"), WriteSong("Closer", "z.chb reverse"))
+        main = StartProgram()
+        SaveMidiSettings(main)
+        Dim show As frm_ShowTime = StartShow()
+
+        show.btn_NextSection.PerformClick()
+        Assert.Equal({"00a.chb"}, ChasesSent())
+        Dim mark As Integer = FreeStylerLines().Length
+        show.btn_NextSection.PerformClick()
+        Assert.Equal({"00b.chb", "01c.chb"}, ChasesSent(mark))
+        Assert.Equal({"FreeStyler message 6 0000", "FreeStyler message 7 0000", "FreeStyler command 505 255", "FreeStyler message 5 01" & Path.Combine(Media, "c.chb"), "FreeStyler message 6 0102", "FreeStyler message 7 0000", "FreeStyler command 506 255"}, FreeStylerLines().Skip(mark + 21))
+        Assert.Equal({1, 2}, SelectedRows(show.dgrid_Sections))
+        mark = FreeStylerLines().Length
+        PlayNote("Pads", NextSectionNote)
+        Pump(Function() ChasesSent(mark).Any())
+
+        Assert.Equal({"00z.chb"}, ChasesSent(mark))
+        Assert.Equal({1}, SelectedRows(show.dgrid_Songs))
+        Assert.Equal({"z.chb"}, Column(show.dgrid_Sections, 0))
+    End Sub
+
+    <Fact>
+    Public Sub NextAndPreviousSongMoveThroughTheSetListAndAClickLoadsASong()
+        WriteSetlist("Summer", WriteSong("One", "a.chb"), WriteSong("Two", "b.chb"), WriteSong("Three", "c.chb", "d.chb"))
+        main = StartProgram()
+        SaveMidiSettings(main)
+        Dim show As frm_ShowTime = StartShow()
+
+        show.btn_NextSong.PerformClick()
+        Assert.Equal({1}, SelectedRows(show.dgrid_Songs))
+        Assert.Equal({"b.chb"}, Column(show.dgrid_Sections, 0))
+        PlayNote("Pads", NextSongNote)
+        Pump(Function() show.dgrid_Songs.CurrentRow.Index = 2)
+        Assert.Equal({"c.chb", "d.chb"}, Column(show.dgrid_Sections, 0))
+        Assert.False(show.btn_NextSong.Enabled)
+        show.btn_PreviousSong.PerformClick()
+        Assert.Equal({1}, SelectedRows(show.dgrid_Songs))
+        Assert.Equal({"b.chb"}, Column(show.dgrid_Sections, 0))
+        Assert.True(show.btn_NextSong.Enabled)
+
+        show.dgrid_Songs.CurrentCell = show.dgrid_Songs.Rows(0).Cells(0)
+        GetType(DataGridView).GetMethod("OnCellClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(show.dgrid_Songs, {New DataGridViewCellEventArgs(0, 0)})
+        Assert.Equal({"a.chb"}, Column(show.dgrid_Sections, 0))
+    End Sub
+
+    <Fact>
+    Public Sub PreviousSectionPlaysTheSectionBefore()
+        WriteSetlist("Summer", WriteSong("Opener", "a.chb repeat reverse", "b.chb", "c.chb"))
+        main = StartProgram()
+        SaveMidiSettings(main)
+        Dim show As frm_ShowTime = StartShow()
+        show.btn_NextSection.PerformClick()
+        show.btn_NextSection.PerformClick()
+        Dim mark As Integer = FreeStylerLines().Length
+
+        show.btn_PreviousSection.PerformClick()
+
+        Assert.Equal({0}, SelectedRows(show.dgrid_Sections))
+        Assert.Equal({"FreeStyler command 525 255", "FreeStyler message 5 00" & Path.Combine(Media, "a.chb"), "FreeStyler message 6 0006", "FreeStyler message 7 0000", "FreeStyler command 505 255"}, FreeStylerLines().Skip(mark))
+        mark = FreeStylerLines().Length
+        PlayNote("Pads", PreviousSectionNote)
+        Pump(Function() FreeStylerLines().Length > mark)
+        Assert.Equal({"00a.chb"}, ChasesSent(mark))
+        Assert.Equal({0}, SelectedRows(show.dgrid_Sections))
+    End Sub
+
+    <Fact>
+    Public Sub BlackoutTogglesByButtonAndByNote()
+        WriteSetlist("Summer", WriteSong("Opener", "a.chb"))
+        main = StartProgram()
+        SaveMidiSettings(main)
+        Dim show As frm_ShowTime = StartShow()
+        Dim mark As Integer = FreeStylerLines().Length
+
+        show.btn_BlackOut.PerformClick()
+        Assert.Equal("Blackout OFF", show.btn_BlackOut.Text)
+        PlayNote("Pads", BlackoutNote)
+        Pump(Function() show.btn_BlackOut.Text = "Blackout")
+
+        Assert.Equal("Blackout", show.btn_BlackOut.Text)
+        Assert.Equal({"FreeStyler command 2 255", "FreeStyler command 2 255"}, FreeStylerLines().Skip(mark))
+    End Sub
+
+End Class
