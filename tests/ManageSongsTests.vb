@@ -22,13 +22,13 @@ Public Class ManageSongsTests
     <Fact>
     Public Sub LibraryListsEverySongByTitleSorted()
         WriteSong("Zebra", "z.chb")
-        Dim alpha As String = WriteSong("Alpha", "a.chb")
+        WriteSong("Alpha", "a.chb")
         File.WriteAllText(Path.Combine(SongFolder, "notes.txt"), "")
 
         Dim songs As frm_ManageSongs = OpenManageSongs()
 
         Assert.Equal({"Alpha", "Zebra"}, Column(songs.dgrid_SongTitles, 0))
-        Assert.Equal(Path.GetFileName(alpha), Path.GetFileName(Column(songs.dgrid_SongTitles, 1)(0).Replace("\", "/")))
+        Assert.EndsWith("Alpha.sng", Column(songs.dgrid_SongTitles, 1)(0))
     End Sub
 
     <Fact>

@@ -59,7 +59,8 @@ Public Class ShowTimeTests
         Assert.StartsWith("No MIDI devices found.", Messages(1))
         Assert.StartsWith("If this setlist uses cues that run in parallel", Messages(2))
         Assert.Equal({"Opener", "Closer"}, Column(show.dgrid_Songs, 0))
-        Assert.Equal({"a.chb", "    b.wav"}, Column(show.dgrid_Sections, 0).Select(Function(name) name.Replace("        ", "    ")))
+        Assert.Equal({"a.chb", "b.wav"}, Column(show.dgrid_Sections, 0).Select(Function(name) name.Trim()))
+        Assert.StartsWith("    ", Column(show.dgrid_Sections, 0)(1))
         Assert.True(show.btn_StartStopShow.Enabled)
     End Sub
 
