@@ -9,10 +9,6 @@ Public Class ManageSetlistsTests
         Return Open(Of frm_ManageSetlists)(AddressOf main.btn_ManageSetlists.PerformClick)
     End Function
 
-    Private Shared Function Column(ByVal grid As DataGridView, ByVal index As Integer) As String()
-        Return grid.Rows.Cast(Of DataGridViewRow)().Select(Function(row) CStr(row.Cells(index).Value)).ToArray()
-    End Function
-
     Private Shared Sub AddSong(ByVal setlists As frm_ManageSetlists, ByVal row As Integer)
         setlists.dgrid_AllSongs.CurrentCell = setlists.dgrid_AllSongs.Rows(row).Cells(0)
         setlists.btn_AddToSetlist.PerformClick()

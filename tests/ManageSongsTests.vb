@@ -15,10 +15,6 @@ Public Class ManageSongsTests
         GetType(Control).GetMethod("OnDragDrop", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, {drop})
     End Sub
 
-    Private Shared Function Column(ByVal grid As DataGridView, ByVal index As Integer) As String()
-        Return grid.Rows.Cast(Of DataGridViewRow)().Select(Function(row) CStr(row.Cells(index).Value)).ToArray()
-    End Function
-
     <Fact>
     Public Sub LibraryListsEverySongByTitleSorted()
         WriteSong("Zebra", "z.chb")
@@ -129,7 +125,7 @@ Public Class ManageSongsTests
                      "FreeStyler message 5 00" & chase("b.chb"), "FreeStyler message 6 0000", "FreeStyler message 7 0000", "FreeStyler command 505 255",
                      "FreeStyler message 5 01" & chase("c.chb"), "FreeStyler message 6 0104", "FreeStyler message 7 0000", "FreeStyler command 506 255"}),
                      FreeStylerLines())
-        Assert.Equal({1, 2}, songs.dgrid_SongList.SelectedRows.Cast(Of DataGridViewRow)().Select(Function(row) row.Index).OrderBy(Function(index) index))
+        Assert.Equal({1, 2}, SelectedRows(songs.dgrid_SongList))
     End Sub
 
     <Fact>

@@ -166,6 +166,16 @@ Public MustInherit Class ShowTimeTest
         GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(control, {EventArgs.Empty})
     End Sub
 
+    ''' <summary>The values of one column of a grid, top to bottom.</summary>
+    Protected Shared Function Column(ByVal grid As DataGridView, ByVal index As Integer) As String()
+        Return grid.Rows.Cast(Of DataGridViewRow)().Select(Function(row) CStr(row.Cells(index).Value)).ToArray()
+    End Function
+
+    ''' <summary>The indexes of the selected rows of a grid, in order.</summary>
+    Protected Shared Function SelectedRows(ByVal grid As DataGridView) As Integer()
+        Return grid.SelectedRows.Cast(Of DataGridViewRow)().Select(Function(row) row.Index).OrderBy(Function(index) index).ToArray()
+    End Function
+
     ''' <summary>Clicks a row of a grid: it becomes the current row, then the grid is clicked.</summary>
     Protected Shared Sub ClickRow(ByVal grid As DataGridView, ByVal row As Integer)
         grid.CurrentCell = grid.Rows(row).Cells(0)

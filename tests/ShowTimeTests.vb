@@ -20,14 +20,6 @@ Public Class ShowTimeTests
         Return show
     End Function
 
-    Private Shared Function Column(ByVal grid As DataGridView, ByVal index As Integer) As String()
-        Return grid.Rows.Cast(Of DataGridViewRow)().Select(Function(row) CStr(row.Cells(index).Value)).ToArray()
-    End Function
-
-    Private Shared Function SelectedRows(ByVal grid As DataGridView) As Integer()
-        Return grid.SelectedRows.Cast(Of DataGridViewRow)().Select(Function(row) row.Index).OrderBy(Function(index) index).ToArray()
-    End Function
-
     ''' <summary>The chases FreeStyler was given, as slot and file name, from the line after the mark.</summary>
     Private Function ChasesSent(Optional ByVal from As Integer = 0) As String()
         Return FreeStylerLines().Skip(from).Where(Function(line) line.StartsWith("FreeStyler message 5 ")).Select(Function(line) line.Substring(21, 2) & Path.GetFileName(line.Substring(23))).ToArray()
