@@ -123,7 +123,8 @@ Public Class ShowTimeTests
         Assert.Equal({1}, SelectedRows(show.dgrid_Songs))
         Assert.Equal({"b.chb"}, Column(show.dgrid_Sections, 0))
         PlayNote("Pads", NextSongNote)
-        Pump(Function() show.dgrid_Songs.CurrentRow.Index = 2)
+        Pump(Function() show.dgrid_Sections.RowCount = 2)
+        Assert.Equal({2}, SelectedRows(show.dgrid_Songs))
         Assert.Equal({"c.chb", "d.chb"}, Column(show.dgrid_Sections, 0))
         Assert.False(show.btn_NextSong.Enabled)
         show.btn_PreviousSong.PerformClick()
@@ -152,7 +153,7 @@ Public Class ShowTimeTests
         Assert.Equal({"FreeStyler command 525 255", "FreeStyler message 5 00" & Path.Combine(Media, "a.chb"), "FreeStyler message 6 0006", "FreeStyler message 7 0000", "FreeStyler command 505 255"}, FreeStylerLines().Skip(mark))
         mark = FreeStylerLines().Length
         PlayNote("Pads", PreviousSectionNote)
-        Pump(Function() FreeStylerLines().Length > mark)
+        Pump(Function() ChasesSent(mark).Any())
         Assert.Equal({"00a.chb"}, ChasesSent(mark))
         Assert.Equal({0}, SelectedRows(show.dgrid_Sections))
     End Sub
