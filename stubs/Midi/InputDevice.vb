@@ -20,6 +20,7 @@ Public Class InputDevice
     Private ReadOnly path As String
     Private receiver As Thread
     Private receiving As Boolean
+    Private opened As Boolean
 
     Private Sub New(ByVal path As String)
         Me.path = path
@@ -54,7 +55,11 @@ Public Class InputDevice
         End Get
     End Property
 
-    Public Property IsOpen As Boolean
+    Public ReadOnly Property IsOpen As Boolean
+        Get
+            Return opened
+        End Get
+    End Property
 
     Public ReadOnly Property IsReceiving As Boolean
         Get
@@ -63,11 +68,11 @@ Public Class InputDevice
     End Property
 
     Public Sub Open()
-        IsOpen = True
+        opened = True
     End Sub
 
     Public Sub Close()
-        IsOpen = False
+        opened = False
     End Sub
 
     ''' <summary>
