@@ -67,9 +67,9 @@ Public MustInherit Class ShowTimeTest
         Return Application.OpenForms.OfType(Of T)().Last()
     End Function
 
-    ''' <summary>Runs the window's messages until the condition holds, or for a moment.</summary>
-    Protected Sub Pump(Optional ByVal condition As Func(Of Boolean) = Nothing, Optional ByVal milliseconds As Integer = 300)
-        Dim deadline As Date = Date.Now.AddMilliseconds(If(condition Is Nothing, milliseconds, 5000))
+    ''' <summary>Runs the window's messages until the condition holds (at most 5 s), or for 300 ms.</summary>
+    Protected Sub Pump(Optional ByVal condition As Func(Of Boolean) = Nothing)
+        Dim deadline As Date = Date.Now.AddMilliseconds(If(condition Is Nothing, 300, 5000))
         Do
             Application.DoEvents()
             Threading.Thread.Sleep(10)
@@ -100,7 +100,7 @@ Public MustInherit Class ShowTimeTest
         Next
     End Sub
 
-    Protected Shared Function ClickButton(ByVal parent As Control, ByVal text As String) As Boolean
+    Private Shared Function ClickButton(ByVal parent As Control, ByVal text As String) As Boolean
         For Each child As Control In parent.Controls
             If TypeOf child Is Button AndAlso child.Text.Replace("&", "") = text Then
                 DirectCast(child, Button).PerformClick()
