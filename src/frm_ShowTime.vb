@@ -854,8 +854,6 @@ Public Class frm_ShowTime
         Dim selectedRowIndex As Integer = 0
         If selectedSectionsCount > 0 Then
             selectedRowIndex = Me.dgrid_Sections.SelectedCells(selectedSectionsCount - 1).RowIndex
-            ' The section before the current one is played; the first stays the first.
-            selectedRowIndex = Math.Max(selectedRowIndex - 1, 0)
         End If
         Me.dgrid_Sections.ClearSelection()
         Me.dgrid_Sections.Rows(selectedRowIndex).Selected = True

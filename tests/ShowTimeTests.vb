@@ -138,7 +138,7 @@ Public Class ShowTimeTests
     End Sub
 
     <Fact>
-    Public Sub PreviousSectionPlaysTheSectionBefore()
+    Public Sub RestartSectionPlaysTheCurrentSectionAgainOrTheFirst()
         WriteSetlist("Summer", WriteSong("Opener", "a.chb repeat reverse", "b.chb", "c.chb"))
         main = StartProgram()
         SaveMidiSettings(main)
@@ -149,13 +149,23 @@ Public Class ShowTimeTests
 
         show.btn_PreviousSection.PerformClick()
 
-        Assert.Equal({0}, SelectedRows(show.dgrid_Sections))
-        Assert.Equal({"FreeStyler command 525 255", "FreeStyler message 5 00" & Path.Combine(Media, "a.chb"), "FreeStyler message 6 0006", "FreeStyler message 7 0000", "FreeStyler command 505 255"}, FreeStylerLines().Skip(mark))
+        Assert.Equal({1}, SelectedRows(show.dgrid_Sections))
+        Assert.Equal({"FreeStyler command 525 255", "FreeStyler message 5 00" & Path.Combine(Media, "b.chb"), "FreeStyler message 6 0000", "FreeStyler message 7 0000", "FreeStyler command 505 255"}, FreeStylerLines().Skip(mark))
         mark = FreeStylerLines().Length
         PlayNote("Pads", PreviousSectionNote)
         Pump(Function() ChasesSent(mark).Any())
-        Assert.Equal({"00a.chb"}, ChasesSent(mark))
+        Assert.Equal({"00b.chb"}, ChasesSent(mark))
+        Assert.Equal({1}, SelectedRows(show.dgrid_Sections))
+        mark = FreeStylerLines().Length
+        show.btn_NextSection.PerformClick()
+        Assert.Equal({"00c.chb"}, ChasesSent(mark))
+
+        show.btn_StartStopShow.PerformClick()
+        show.btn_StartStopShow.PerformClick()
+        mark = FreeStylerLines().Length
+        show.btn_PreviousSection.PerformClick()
         Assert.Equal({0}, SelectedRows(show.dgrid_Sections))
+        Assert.Equal({"FreeStyler message 5 00" & Path.Combine(Media, "a.chb"), "FreeStyler message 6 0006"}, FreeStylerLines().Skip(mark + 1).Take(2))
     End Sub
 
     <Fact>
