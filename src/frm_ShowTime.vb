@@ -188,6 +188,7 @@ Public Class frm_ShowTime
             Dim result As DialogResult = MessageBox.Show("If you're controlling FreeStyler using a MIDI device please click 'Cancel' and choose a MIDI device from the Settings menu otherwise click 'OK' to proceed", "No MIDI input device found", MessageBoxButtons.OKCancel)
             If result = DialogResult.Cancel Then
                 Me.Close()
+                Return
             End If
         End If
 
@@ -507,6 +508,7 @@ Public Class frm_ShowTime
             Me.btn_BlackOut.Enabled = False
             Me.btn_NextSection.Enabled = False
             Me.btn_NextSong.Enabled = False
+            Me.btn_PreviousSong.Enabled = False
             Me.btn_PreviousSection.Enabled = False
             Me.dgrid_Songs.ClearSelection()
             Me.dgrid_Sections.Rows.Clear()

@@ -54,6 +54,15 @@ Public Class ShowTimeTests
         Assert.Equal({"a.chb", "b.wav"}, Column(show.dgrid_Sections, 0).Select(Function(name) name.Trim()))
         Assert.StartsWith("    ", Column(show.dgrid_Sections, 0)(1))
         Assert.True(show.btn_StartStopShow.Enabled)
+
+        show = OpenShowTime()
+        show.combo_SetLists.SelectedIndex = 0
+        Messages.Clear()
+        Answer("Cancel")
+        show.btn_UseSetlist.PerformClick()
+        Assert.Single(Messages)
+        Assert.True(show.IsDisposed)
+        Assert.True(main.Visible)
     End Sub
 
     <Fact>
@@ -135,6 +144,8 @@ Public Class ShowTimeTests
         show.dgrid_Songs.CurrentCell = show.dgrid_Songs.Rows(0).Cells(0)
         GetType(DataGridView).GetMethod("OnCellClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(show.dgrid_Songs, {New DataGridViewCellEventArgs(0, 0)})
         Assert.Equal({"a.chb"}, Column(show.dgrid_Sections, 0))
+        show.btn_StartStopShow.PerformClick()
+        Assert.False(show.btn_PreviousSong.Enabled)
     End Sub
 
     <Fact>
