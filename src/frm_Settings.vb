@@ -77,6 +77,7 @@ Public Class frm_Settings
             ' returns False for that name, so the outcome is the same.
             If (Not activeMidiDevice.Equals("")) And (findMidiDevice(activeMidiDevice)) Then
                 chkbox_midi.Checked = True
+                combo_MidiDevices.SelectedItem = activeMidiDevice
 
                 'Next Section
                 Dim nextSec As String
@@ -376,6 +377,7 @@ Public Class frm_Settings
             MsgBox("At least one MIDI note needs to be defined for MIDI triggering to work")
 
             btn_Save.Enabled = False
+            Exit Sub
         End If
 
         'Check to ensure that all note vales are unique
@@ -386,6 +388,7 @@ Public Class frm_Settings
 
 
             btn_Save.Enabled = False
+            Exit Sub
         End If
 
         'Set useMidi to active

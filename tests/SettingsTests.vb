@@ -74,7 +74,11 @@ Public Class SettingsTests
         Assert.Empty(Messages)
         Dim settings As frm_Settings = OpenSettings(main)
         Assert.True(settings.chkbox_midi.Checked)
+        Assert.Equal("Pads", settings.combo_MidiDevices.SelectedItem)
         Assert.Equal({"C4", "D4", "E4", "F4"}, Notes(settings))
+        settings.btn_Save.PerformClick()
+        Assert.Equal("Pads", Registry.GetValue(RootKey, "activeMidiDevice", Nothing))
+        Assert.Equal(1, Registry.GetValue(RootKey, "deviceId", Nothing))
     End Sub
 
     <Fact>
@@ -84,8 +88,9 @@ Public Class SettingsTests
         ClickOn(settings.chkbox_midi)
         settings.btn_Save.PerformClick()
         Assert.Equal({"At least one MIDI note needs to be defined for MIDI triggering to work"}, Messages)
+        Assert.Null(Registry.GetValue(RootKey, "useMidi", Nothing))
+        Assert.False(settings.IsDisposed)
 
-        settings = OpenSettings(main)
         settings.combo_MidiDevices.SelectedIndex = 1
         settings.btn_SelectDevice.PerformClick()
         Learn(settings.btn_NextSectionListen, settings.btn_NextSectionStop, settings.txt_NextSection, 60)
@@ -93,6 +98,8 @@ Public Class SettingsTests
         Messages.Clear()
         settings.btn_Save.PerformClick()
         Assert.Equal({"At least one MIDI note has been defined for two or more actions.  Please ensure that MIDI notes are unique"}, Messages)
+        Assert.Null(Registry.GetValue(RootKey, "useMidi", Nothing))
+        Assert.False(settings.IsDisposed)
     End Sub
 
 End Class
