@@ -498,7 +498,7 @@ Public Class frm_Settings
 
     ''' <summary>
     ''' Save stays enabled in both states so that turning MIDI off can still be saved as useMidi
-    ''' False.
+    ''' False. Save's note checks still apply, so at least one note must be set.
     ''' </summary>
     Private Sub chkbox_midi_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkbox_midi.CheckedChanged
         If chkbox_midi.Checked = True Then
