@@ -11,8 +11,10 @@ Public Class ShowTimeTests
         Return Open(Of frm_ShowTime)(AddressOf main.Button1.PerformClick)
     End Function
 
-    ''' <summary>Opens Show Time, uses the only set list and starts the show.</summary>
+    ''' <summary>Saves the MIDI settings, opens Show Time, uses the only set list and starts the show.</summary>
     Private Function StartShow() As frm_ShowTime
+        main = StartProgram()
+        SaveMidiSettings(main)
         Dim show As frm_ShowTime = OpenShowTime()
         show.combo_SetLists.SelectedIndex = 0
         show.btn_UseSetlist.PerformClick()
@@ -82,8 +84,6 @@ Public Class ShowTimeTests
     <Fact>
     Public Sub StartShowOpensTheSavedDeviceAndStopShowClosesIt()
         WriteSetlist("Summer", WriteSong("Opener", "a.chb"))
-        main = StartProgram()
-        SaveMidiSettings(main)
         Dim pads As Midi.InputDevice = Midi.InputDevice.InstalledDevices(1)
 
         Dim show As frm_ShowTime = StartShow()
@@ -101,8 +101,6 @@ Public Class ShowTimeTests
     <Fact>
     Public Sub NextSectionPlaysEachSectionOrParallelRunThenTheNextSong()
         WriteSetlist("Summer", WriteSong("Opener", "a.chb", "b.chb parallel", "c.chb parallel repeat"), WriteSong("Closer", "z.chb reverse"))
-        main = StartProgram()
-        SaveMidiSettings(main)
         Dim show As frm_ShowTime = StartShow()
 
         show.btn_NextSection.PerformClick()
@@ -124,8 +122,6 @@ Public Class ShowTimeTests
     <Fact>
     Public Sub NextAndPreviousSongMoveThroughTheSetListAndAClickLoadsASong()
         WriteSetlist("Summer", WriteSong("One", "a.chb"), WriteSong("Two", "b.chb"), WriteSong("Three", "c.chb", "d.chb"))
-        main = StartProgram()
-        SaveMidiSettings(main)
         Dim show As frm_ShowTime = StartShow()
 
         show.btn_NextSong.PerformClick()
@@ -151,8 +147,6 @@ Public Class ShowTimeTests
     <Fact>
     Public Sub RestartSectionPlaysTheCurrentSectionAgainOrTheFirst()
         WriteSetlist("Summer", WriteSong("Opener", "a.chb repeat reverse", "b.chb", "c.chb"))
-        main = StartProgram()
-        SaveMidiSettings(main)
         Dim show As frm_ShowTime = StartShow()
         show.btn_NextSection.PerformClick()
         show.btn_NextSection.PerformClick()
@@ -182,8 +176,6 @@ Public Class ShowTimeTests
     <Fact>
     Public Sub BlackoutTogglesByButtonAndByNote()
         WriteSetlist("Summer", WriteSong("Opener", "a.chb"))
-        main = StartProgram()
-        SaveMidiSettings(main)
         Dim show As frm_ShowTime = StartShow()
         Dim mark As Integer = FreeStylerLines().Length
 

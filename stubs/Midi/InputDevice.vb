@@ -127,7 +127,7 @@ Public Class InputDevice
         If kind = &H90 AndAlso velocity > 0 Then
             RaiseEvent NoteOn(New NoteOnMessage(New Pitch(note)))
         ElseIf kind = &H80 OrElse kind = &H90 Then
-            RaiseEvent NoteOff(New NoteOffMessage(New Pitch(note)))
+            RaiseEvent NoteOff(New NoteOffMessage())
         End If
     End Sub
 

@@ -10,14 +10,8 @@ Public Class NoteOnMessage
 
 End Class
 
+' ShowTime reads nothing from a note-off message.
 Public Class NoteOffMessage
-
-    Public Sub New(ByVal pitch As Pitch)
-        Me.Pitch = pitch
-    End Sub
-
-    Public ReadOnly Property Pitch As Pitch
-
 End Class
 
 ''' <summary>
