@@ -8,6 +8,8 @@ Public Class PreviewSummarizer
 
 
     Private inputDevice As InputDevice
+    ' The context of the window thread that creates this listener.
+    Private ReadOnly windowContext As Threading.SynchronizationContext = Threading.SynchronizationContext.Current
 
     ' Our constructor captures the instance of our inputDevice
     ' and registers some events
@@ -47,28 +49,32 @@ Public Class PreviewSummarizer
             Dim baseDate As New DateTime(1970, 1, 1)
             Dim currentDateInMilliseconds As Long
 
-            currentDateInMilliseconds = (DateTime.Now - baseDate).TotalMilliseconds()
+            currentDateInMilliseconds = (DateTime.UtcNow - baseDate).TotalMilliseconds()
             ' A note is acted on only if at least 1000 ms have passed since the last accepted
             ' note. With notes at 5000 and 5600, the second is dropped; a note at 6000 would run.
             ' Any accepted note starts a new window, whether it matched or not.
             If currentDateInMilliseconds - currentMidiTime >= 1000 Then
-                Select Case noteName
-                    Case nextPreviewObject
-                        System.Console.WriteLine("Next section called by MIDI")
-                        Dim currentPreviewType As String
-                        currentPreviewType = "frm_ManageSongs"
+                ' The song manager is looked up and called on its window's thread, not on the MIDI
+                ' input's.
+                windowContext.Send(Sub()
+                    Select Case noteName
+                        Case nextPreviewObject
+                            System.Console.WriteLine("Next section called by MIDI")
+                            Dim currentPreviewType As String
+                            currentPreviewType = "frm_ManageSongs"
 
-                        ' Find the currentPreviewInstance
+                            ' Find the currentPreviewInstance
 
-                        Dim instance = (From form In Application.OpenForms.Cast(Of Object)() Where form.GetType().Name = currentPreviewType Select form).FirstOrDefault()
+                            Dim instance = (From form In Application.OpenForms.Cast(Of Object)() Where form.GetType().Name = currentPreviewType Select form).FirstOrDefault()
 
-                        ' If instance is nothing, the form is no longer open.
-                        If Not instance Is Nothing Then
-                            ' CallNextSection
-                            instance.NextSection()
-                        End If
+                            ' If instance is nothing, the form is no longer open.
+                            If Not instance Is Nothing Then
+                                ' CallNextSection
+                                instance.NextSection()
+                            End If
 
-                End Select
+                    End Select
+                End Sub, Nothing)
                 ' ShowtimeSummarizer reads and writes this same value, so notes in preview and in
                 ' the show share one 1000 ms window.
                 My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Jalrinia_Ltd\ShowTime\", "lastMidiTime", currentDateInMilliseconds)

@@ -7,6 +7,8 @@ Imports Midi
 Public Class ShowtimeSummarizer
 
     Private inputDevice As InputDevice
+    ' The context of the window thread that creates this listener.
+    Private ReadOnly windowContext As Threading.SynchronizationContext = Threading.SynchronizationContext.Current
 
 
     ' Our constructor captures the instance of our inputDevice
@@ -61,82 +63,86 @@ Public Class ShowtimeSummarizer
             Dim currentDateInMilliseconds As Long
 
             ' TotalMilliseconds is a Double; assigning it to a Long rounds it to whole
-            ' milliseconds since the start of 1970 in local time.
-            currentDateInMilliseconds = (DateTime.Now - baseDate).TotalMilliseconds()
+            ' milliseconds since the start of 1970 in UTC, which a change of local time leaves as
+            ' it is.
+            currentDateInMilliseconds = (DateTime.UtcNow - baseDate).TotalMilliseconds()
             ' Same 1000 ms gap as in preview, sharing lastMidiTime. Any accepted note starts the
             ' next window, whether it matched or not.
             If currentDateInMilliseconds - currentMidiTime >= 1000 Then
-            ' The first matching Case wins, so a note mapped to more than one action fires only
-            ' one. The priority is next section, then next song, then previous section, then
-            ' blackout.
-            Select Case noteName
-                Case nextSectionObject
+                ' The window is looked up and called on its own thread, not on the MIDI input's.
+                windowContext.Send(Sub()
+                    ' The first matching Case wins, so a note mapped to more than one action fires only
+                    ' one. The priority is next section, then next song, then previous section, then
+                    ' blackout.
+                    Select Case noteName
+                        Case nextSectionObject
 
-                    System.Console.WriteLine("Next section called by MIDI")
-                    Dim currentShowtimeType As String
-                    ' The form is looked up by type name on every note; if the window is closed or
-                    ' the class is renamed, the action is skipped. The call is late bound, so the
-                    ' method name must exist on the form at run time.
-                    currentShowtimeType = "frm_ShowTime"
+                            System.Console.WriteLine("Next section called by MIDI")
+                            Dim currentShowtimeType As String
+                            ' The form is looked up by type name on every note; if the window is closed or
+                            ' the class is renamed, the action is skipped. The call is late bound, so the
+                            ' method name must exist on the form at run time.
+                            currentShowtimeType = "frm_ShowTime"
 
-                    ' Find the current ShowTime instance
+                            ' Find the current ShowTime instance
 
-                    Dim instance = (From form In Application.OpenForms.Cast(Of Object)() Where form.GetType().Name = currentShowtimeType Select form).FirstOrDefault()
+                            Dim instance = (From form In Application.OpenForms.Cast(Of Object)() Where form.GetType().Name = currentShowtimeType Select form).FirstOrDefault()
 
-                    ' If instance is nothing, the form is no longer open.
-                    If Not instance Is Nothing Then
-                            ' CallNextSection
-                            instance.nextSection()
-                    End If
+                            ' If instance is nothing, the form is no longer open.
+                            If Not instance Is Nothing Then
+                                    ' CallNextSection
+                                    instance.nextSection()
+                            End If
 
-                Case nextSongObject
+                        Case nextSongObject
 
-                    System.Console.WriteLine("Next song called by MIDI")
-                    Dim currentShowtimeType As String
-                    currentShowtimeType = "frm_ShowTime"
+                            System.Console.WriteLine("Next song called by MIDI")
+                            Dim currentShowtimeType As String
+                            currentShowtimeType = "frm_ShowTime"
 
-                    ' Find the current ShowTime instance
+                            ' Find the current ShowTime instance
 
-                    Dim instance = (From form In Application.OpenForms.Cast(Of Object)() Where form.GetType().Name = currentShowtimeType Select form).FirstOrDefault()
+                            Dim instance = (From form In Application.OpenForms.Cast(Of Object)() Where form.GetType().Name = currentShowtimeType Select form).FirstOrDefault()
 
-                    ' If instance is nothing, the form is no longer open.
-                    If Not instance Is Nothing Then
-                            ' CallNextSong
-                            instance.nextSong()
-                    End If
+                            ' If instance is nothing, the form is no longer open.
+                            If Not instance Is Nothing Then
+                                    ' CallNextSong
+                                    instance.nextSong()
+                            End If
 
-                Case previousSectionObject
+                        Case previousSectionObject
 
-                    System.Console.WriteLine("Previous section called by MIDI")
-                    Dim currentShowtimeType As String
-                    currentShowtimeType = "frm_ShowTime"
+                            System.Console.WriteLine("Previous section called by MIDI")
+                            Dim currentShowtimeType As String
+                            currentShowtimeType = "frm_ShowTime"
 
-                    ' Find the current ShowTime instance
+                            ' Find the current ShowTime instance
 
-                    Dim instance = (From form In Application.OpenForms.Cast(Of Object)() Where form.GetType().Name = currentShowtimeType Select form).FirstOrDefault()
+                            Dim instance = (From form In Application.OpenForms.Cast(Of Object)() Where form.GetType().Name = currentShowtimeType Select form).FirstOrDefault()
 
-                    ' If instance is nothing, the form is no longer open.
-                    If Not instance Is Nothing Then
-                            ' CallPreviousSection
-                            instance.previousSection()
-                    End If
+                            ' If instance is nothing, the form is no longer open.
+                            If Not instance Is Nothing Then
+                                    ' CallPreviousSection
+                                    instance.previousSection()
+                            End If
 
-                Case blackoutObject
+                        Case blackoutObject
 
-                    System.Console.WriteLine("Blackout called by MIDI")
-                    Dim currentShowtimeType As String
-                    currentShowtimeType = "frm_ShowTime"
+                            System.Console.WriteLine("Blackout called by MIDI")
+                            Dim currentShowtimeType As String
+                            currentShowtimeType = "frm_ShowTime"
 
-                    ' Find the current ShowTime instance
+                            ' Find the current ShowTime instance
 
-                    Dim instance = (From form In Application.OpenForms.Cast(Of Object)() Where form.GetType().Name = currentShowtimeType Select form).FirstOrDefault()
+                            Dim instance = (From form In Application.OpenForms.Cast(Of Object)() Where form.GetType().Name = currentShowtimeType Select form).FirstOrDefault()
 
-                    ' If instance is nothing, the form is no longer open.
-                    If Not instance Is Nothing Then
-                            ' CallBlackout
-                            instance.blackout()
-                    End If
-                End Select
+                            ' If instance is nothing, the form is no longer open.
+                            If Not instance Is Nothing Then
+                                    ' CallBlackout
+                                    instance.blackout()
+                            End If
+                    End Select
+                End Sub, Nothing)
                 ' Written only after an accepted note, so dropped notes never extend the wait.
                 My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Jalrinia_Ltd\ShowTime\", "lastMidiTime", currentDateInMilliseconds)
 

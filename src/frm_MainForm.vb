@@ -35,6 +35,7 @@ Public Class frm_MainForm
         ' Create the registry keys.
         Dim myRegistry As RegistryKey
         myRegistry = My.Computer.Registry.CurrentUser.CreateSubKey("Software\Jalrinia_Ltd\ShowTime")
+        myRegistry.Close()
 
         ' Store the installation path, which we've just grabbed, in the registry.
         Registry.SetValue("HKEY_CURRENT_USER\Software\Jalrinia_Ltd\ShowTime\", "InstallationPath", strInstallationPath)

@@ -139,7 +139,7 @@ Public Class frm_Settings
         ' The display name becomes part of the key path. A name containing a backslash therefore
         ' maps to a deeper subkey.
         RegistryPath = "HKEY_CURRENT_USER\Software\Jalrinia_Ltd\ShowTime\" & selectedDevice & "\"
-        My.Computer.Registry.CurrentUser.CreateSubKey(RegistryPath)
+        My.Computer.Registry.CurrentUser.CreateSubKey("Software\Jalrinia_Ltd\ShowTime\" & selectedDevice).Close()
         Console.WriteLine("RegistryPath: " & RegistryPath)
 
         Console.WriteLine("Index: " & deviceId)
@@ -341,8 +341,22 @@ Public Class frm_Settings
         btn_NextSongListen.Enabled = True
         btn_BlackOutListen.Enabled = True
         btn_BlackOutStop.Enabled = False
+        btn_SelectDevice.Enabled = True
         btn_Cancel.Enabled = True
         btn_Save.Enabled = True
+    End Sub
+
+    ''' <summary>
+    ''' A capture still running when the window closes is stopped as its Stop button does, so no
+    ''' later note reaches the closed window.
+    ''' </summary>
+    Private Sub frm_Settings_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles MyBase.FormClosed
+        If btn_NextSectionStop.Enabled Or btn_PreviousSectionStop.Enabled Or btn_NextSongStop.Enabled Or btn_BlackOutStop.Enabled Then
+            Dim device As Midi.InputDevice = Midi.InputDevice.InstalledDevices.Item(combo_MidiDevices.SelectedIndex)
+            device.StopReceiving()
+            device.Close()
+            device.RemoveAllEventHandlers()
+        End If
     End Sub
 
     Private Sub btn_Cancel_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btn_Cancel.Click

@@ -89,6 +89,7 @@ Public Class frm_ShowTime
         Dim files As ObjectModel.ReadOnlyCollection(Of String) = My.Computer.FileSystem.GetFiles(folderPath, FileIO.SearchOption.SearchTopLevelOnly, "*.set")
         Dim result As String = ""
         For Each fileName As String In files
+            result = ""
             Using reader As XmlReader = XmlReader.Create(fileName)
                 While reader.Read
                     reader.MoveToContent()
@@ -215,6 +216,7 @@ Public Class frm_ShowTime
         ' list from loading.
         Dim songFound As Boolean = False
         Dim parallelUsed As Boolean = False
+        Dim songCount As Integer = 0
         If (Not String.IsNullOrEmpty(setlistName)) Then
 
             setFileName = getSetlistFile(setListPath, setlistName)
@@ -240,12 +242,12 @@ Public Class frm_ShowTime
                             End If
                         End If
                         If Not String.IsNullOrEmpty(name) And Not String.IsNullOrEmpty(file) Then
-
+                            songCount = songCount + 1
 
                             Dim sectionName As String = ""
                             Dim sectionFile As String = ""
                             Dim parallel As String = ""
-                            If (Not String.IsNullOrEmpty(file)) Then
+                            If My.Computer.FileSystem.FileExists(file) Then
                                 Using sectionReader As XmlReader = XmlReader.Create(file)
 
                                     While sectionReader.Read
@@ -287,11 +289,15 @@ Public Class frm_ShowTime
                                 End Using
                             Else
                                 songFound = True
-                                MsgBox("Song file name is null")
+                                MsgBox("Song file '" + file + "' is missing")
                             End If
                         End If
                     End While
                 End Using
+                If songCount = 0 Then
+                    songFound = True
+                    MsgBox("Set list '" + setlistName + "' has no songs")
+                End If
             Else
                 songFound = True
                 MsgBox("Set list file name is null")
@@ -401,7 +407,7 @@ Public Class frm_ShowTime
                     sectionName = "    " + sectionName
 
                 End If
-                If Not String.IsNullOrEmpty(sectionName) And Not String.IsNullOrEmpty(sectionFile) And Not String.IsNullOrEmpty(repeat) And Not String.IsNullOrEmpty(parallel) And Not String.IsNullOrEmpty(reverse) Then
+                If Not String.IsNullOrEmpty(sectionName) And Not String.IsNullOrEmpty(sequenceFile) And Not String.IsNullOrEmpty(repeat) And Not String.IsNullOrEmpty(parallel) And Not String.IsNullOrEmpty(reverse) Then
                     Me.dgrid_Sections.Rows.Add(sectionName, sequenceFile, repeat, parallel, reverse)
                     sectionName = ""
                     sequenceFile = ""
@@ -814,11 +820,14 @@ Public Class frm_ShowTime
                     ' path is sent unchanged.
                     sequenceFilePath = Replace(sequenceFilePath, "C:\FreeStyler\Chases\", "")
 
-                    If row < 10 Then
-                        paddedRow = "0" + row.ToString()
+                    ' The slot is the one that this chase's run command starts: 00 for 505, 01 for
+                    ' 506, so a sound before it in the run takes no slot.
+                    Dim slot As Integer = commandRunSingle - 505
+                    If slot < 10 Then
+                        paddedRow = "0" + slot.ToString()
                     End If
-                    If row >= 10 Then
-                        paddedRow = row.ToString()
+                    If slot >= 10 Then
+                        paddedRow = slot.ToString()
                     End If
                     If options < 10 Then
                         paddedOptions = "0" + options.ToString()

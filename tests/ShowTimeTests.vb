@@ -68,16 +68,24 @@ Public Class ShowTimeTests
     End Sub
 
     <Fact>
-    Public Sub UseSetlistReportsAMissingSectionFileAndLoadsNoSongs()
-        WriteSetlist("Summer", WriteSong("Opener", "a.chb", "b.chb"))
+    Public Sub UseSetlistReportsAMissingFileOrAnEmptySetListAndLoadsNoSongs()
+        Dim closer As String = WriteSong("Closer", "z.chb")
+        WriteSetlist("Summer", WriteSong("Opener", "a.chb", "b.chb"), closer)
+        WriteSetlist("Winter")
         File.Delete(Path.Combine(Media, "b.chb"))
+        File.Delete(closer)
         Dim show As frm_ShowTime = OpenShowTime()
         show.combo_SetLists.SelectedIndex = 0
 
         show.btn_UseSetlist.PerformClick()
 
         Assert.Contains("Sequence file '" & Path.Combine(Media, "b.chb") & "' is missing", Messages)
+        Assert.Contains("Song file '" & closer & "' is missing", Messages)
         Assert.Equal(0, show.dgrid_Songs.RowCount)
+        Assert.False(show.btn_StartStopShow.Enabled)
+        show.combo_SetLists.SelectedIndex = 1
+        show.btn_UseSetlist.PerformClick()
+        Assert.Contains("Set list 'Winter' has no songs", Messages)
         Assert.False(show.btn_StartStopShow.Enabled)
     End Sub
 
@@ -100,16 +108,17 @@ Public Class ShowTimeTests
 
     <Fact>
     Public Sub NextSectionPlaysEachSectionOrParallelRunThenTheNextSong()
-        WriteSetlist("Summer", WriteSong("Opener", "a.chb", "b.chb parallel", "c.chb parallel repeat"), WriteSong("Closer", "z.chb reverse"))
+        WriteSetlist("Summer", WriteSong("Opener", "a.chb", "b.wav parallel", "c.chb parallel", "d.chb parallel repeat"), WriteSong("Closer", "z.chb reverse"))
         Dim show As frm_ShowTime = StartShow()
 
         show.btn_NextSection.PerformClick()
         Assert.Equal({"00a.chb"}, ChasesSent())
         Dim mark As Integer = FreeStylerLines().Length
         show.btn_NextSection.PerformClick()
-        Assert.Equal({"00b.chb", "01c.chb"}, ChasesSent(mark))
-        Assert.Equal({"FreeStyler message 6 0000", "FreeStyler message 7 0000", "FreeStyler command 505 255", "FreeStyler message 5 01" & Path.Combine(Media, "c.chb"), "FreeStyler message 6 0102", "FreeStyler message 7 0000", "FreeStyler command 506 255"}, FreeStylerLines().Skip(mark + 21))
-        Assert.Equal({1, 2}, SelectedRows(show.dgrid_Sections))
+        ' The sound takes no slot: the chases after it go to slots 00 and 01, run by 505 and 506.
+        Assert.Equal({"00c.chb", "01d.chb"}, ChasesSent(mark))
+        Assert.Equal({"FreeStyler message 6 0000", "FreeStyler message 7 0000", "FreeStyler command 505 255", "FreeStyler message 5 01" & Path.Combine(Media, "d.chb"), "FreeStyler message 6 0102", "FreeStyler message 7 0000", "FreeStyler command 506 255"}, FreeStylerLines().Skip(mark + 21))
+        Assert.Equal({1, 2, 3}, SelectedRows(show.dgrid_Sections))
         mark = FreeStylerLines().Length
         PlayNote("Pads", NextSectionNote)
         Pump(Function() ChasesSent(mark).Any())
