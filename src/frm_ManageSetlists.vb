@@ -60,6 +60,7 @@ Public Class frm_ManageSetlists
 
 
         For Each foundSong As String In songNameList
+            songTitleFromFile = ""
             Using reader As XmlReader = XmlReader.Create(foundSong)
 
                 'obtain songname (title) from within file
@@ -142,6 +143,10 @@ Public Class frm_ManageSetlists
     '   to the setlist
     Private Sub btn_AddToSetlist_Click(sender As System.Object, e As System.EventArgs) Handles btn_AddToSetlist.Click
 
+        ' With no song in the library there is nothing to add.
+        If dgrid_AllSongs.CurrentRow Is Nothing Then
+            Exit Sub
+        End If
         Dim selectedRowIndex As Integer
         selectedRowIndex = dgrid_AllSongs.CurrentRow.Index
 
@@ -189,8 +194,11 @@ Public Class frm_ManageSetlists
     Private Sub dgrid_SetlistSongs_RowClick(sender As System.Object, e As System.EventArgs) _
         Handles dgrid_SetlistSongs.Click
 
-        enable_updown_buttons()
-        btn_RemoveFromSetlist.Enabled = True
+        ' An empty set list has no row to move or remove.
+        If dgrid_SetlistSongs.Rows.Count > 0 Then
+            enable_updown_buttons()
+            btn_RemoveFromSetlist.Enabled = True
+        End If
 
     End Sub
 
@@ -206,15 +214,15 @@ Public Class frm_ManageSetlists
             btn_MoveSongDown.Enabled = True
         End If
 
-        ' These checks run in this order, so when a single row is both first and last, the last
-        ' check decides.
+        ' These checks run in this order, so a single row, both first and last, leaves both
+        ' disabled.
         If dgrid_SetlistSongs.CurrentCell.RowIndex = 0 Then
             btn_MoveSongUp.Enabled = False
             btn_MoveSongDown.Enabled = True
         End If
 
         If dgrid_SetlistSongs.CurrentCell.RowIndex = (dgrid_SetlistSongs.Rows.Count() - 1) Then
-            btn_MoveSongUp.Enabled = True
+            btn_MoveSongUp.Enabled = dgrid_SetlistSongs.CurrentCell.RowIndex > 0
             btn_MoveSongDown.Enabled = False
         End If
 
@@ -227,7 +235,8 @@ Public Class frm_ManageSetlists
     Private Sub MoveRow(ByVal i As Integer)
         Try
 
-            If dgrid_SetlistSongs.SelectedCells.Count > 0 Then
+            ' Nothing moves when the new position lies outside the grid, so no row is lost.
+            If dgrid_SetlistSongs.SelectedCells.Count > 0 AndAlso dgrid_SetlistSongs.CurrentCell.RowIndex + i >= 0 AndAlso dgrid_SetlistSongs.CurrentCell.RowIndex + i < dgrid_SetlistSongs.Rows.Count Then
 
                 Dim selectedRowIndex As Integer = dgrid_SetlistSongs.CurrentCell.RowIndex
                 Dim selectedColumnIndex As Integer = dgrid_SetlistSongs.CurrentCell.ColumnIndex
@@ -334,8 +343,8 @@ Public Class frm_ManageSetlists
                 writer.Close()
             End Using
 
+            btn_SaveSetlist.Enabled = False
         End If
-        btn_SaveSetlist.Enabled = False
     End Sub
 
     ''' <summary>
@@ -372,6 +381,7 @@ Public Class frm_ManageSetlists
         Dim setlistTitleFromFile As String = ""
 
         For Each foundSetlist As String In setlistNameList
+            setlistTitleFromFile = ""
             Using reader As XmlReader = XmlReader.Create(foundSetlist)
 
                 'obtain setlist name (title) from within file
@@ -522,7 +532,7 @@ Public Class frm_ManageSetlists
 
             If dgrid_SetlistSongs.Rows.Count > 0 Then
                 btn_MoveSongUp.Enabled = False
-                btn_MoveSongDown.Enabled = True
+                btn_MoveSongDown.Enabled = dgrid_SetlistSongs.Rows.Count > 1
             End If
             dgrid_SetlistSongs.ClearSelection()
 
@@ -566,13 +576,12 @@ Public Class frm_ManageSetlists
 
         getSetLists(setlistPath)
 
+        ' Delete stays disabled unless the load below finds a setlist.
+        btn_DeleteSetlist.Enabled = False
         If combo_SetlistList.Items.Count > 0 Then
             ' Selecting the first item raises SelectedValueChanged, which loads that setlist and
             ' enables Delete.
             combo_SetlistList.SelectedIndex = 0
         End If
-        ' This runs after the load above, so Delete ends up disabled even when a setlist was
-        ' loaded.
-        btn_DeleteSetlist.Enabled = False
     End Sub
 End Class

@@ -37,12 +37,11 @@ Public Class frm_ManageSongs
         'Get song files
         Dim fileNames As System.Collections.ObjectModel.ReadOnlyCollection(Of String) = My.Computer.FileSystem.GetFiles(
             folderPath, Microsoft.VisualBasic.FileIO.SearchOption.SearchTopLevelOnly, "*.sng")
-        ' title is not reset between files, so a song file without a title element is listed under
-        ' the title of the file read before it.
         Dim title As String = ""
         dgrid_SongTitles.Rows.Clear()
         'Loop through files and extract Song Title and Location
         For Each songFile As String In fileNames
+            title = ""
             Using reader As XmlReader = XmlReader.Create(songFile)
                 While reader.Read()
                     reader.MoveToContent()
@@ -179,10 +178,10 @@ Public Class frm_ManageSongs
                 writer.WriteEndDocument()
                 writer.Close()
             End Using
+            'Disable Save
+            btn_SaveSong.Enabled = False
         End If
 
-        'Disable Save
-        btn_SaveSong.Enabled = False
         ' Runs whether the dialog was accepted or cancelled. Rereading the library makes a newly
         ' saved title appear in sorted position.
         ListFiles(path)
@@ -244,7 +243,7 @@ Public Class frm_ManageSongs
             If dgrid_SongList.Rows.Count > 0 Then
                 ' These settings match what enable_updown_buttons gives for the first row.
                 btn_SectionUp.Enabled = False
-                btn_SectionDown.Enabled = True
+                btn_SectionDown.Enabled = dgrid_SongList.Rows.Count > 1
                 btn_SectionRemove.Enabled = True
                 btn_AddFiles.Enabled = True
                 chk_Preview.Enabled = True
@@ -279,7 +278,8 @@ Public Class frm_ManageSongs
     ''' </summary>
     Private Sub MoveRow(ByVal index As Integer)
         Try
-            If dgrid_SongList.SelectedCells.Count > 0 Then
+            ' Nothing moves when the new position lies outside the grid, so no row is lost.
+            If dgrid_SongList.SelectedCells.Count > 0 AndAlso dgrid_SongList.CurrentCell.RowIndex + index >= 0 AndAlso dgrid_SongList.CurrentCell.RowIndex + index < dgrid_SongList.Rows.Count Then
                 ' The row must leave the collection before it can be inserted again at the old
                 ' index plus the offset. The current cell is then restored in the same column.
                 Dim selectRow As Integer = dgrid_SongList.CurrentCell.RowIndex
@@ -394,14 +394,14 @@ Public Class frm_ManageSongs
             btn_SectionUp.Enabled = True
             btn_SectionDown.Enabled = True
         End If
-        ' A single-row grid meets both the first-row and last-row checks. The last check wins,
-        ' leaving Up enabled and Down disabled.
+        ' A single-row grid meets both the first-row and last-row checks, which leave Up and Down
+        ' both disabled.
         If dgrid_SongList.CurrentCell.RowIndex = 0 Then
             btn_SectionUp.Enabled = False
             btn_SectionDown.Enabled = True
         End If
         If dgrid_SongList.CurrentCell.RowIndex = dgrid_SongList.Rows.Count - 1 Then
-            btn_SectionUp.Enabled = True
+            btn_SectionUp.Enabled = dgrid_SongList.CurrentCell.RowIndex > 0
             btn_SectionDown.Enabled = False
         End If
 
@@ -559,14 +559,14 @@ Public Class frm_ManageSongs
                     ' Only this exact folder prefix is removed. A chase stored elsewhere is sent
                     ' with its full path.
                     sequence = Replace(sequence, "C:\FreeStyler\Chases\", "")
-                    ' The two-digit prefix is the slot index in sequenceData, and that index
-                    ' counts wav slots too. A group of a wav followed by a chase sends the chase
-                    ' with prefix "01".
-                    If idx < 10 Then
-                        sequenceFSName = "0" + (idx).ToString
+                    ' The two-digit prefix is the slot that this chase's command runs: "00" for 505,
+                    ' "01" for 506. A group of a wav followed by a chase sends the chase with
+                    ' prefix "00".
+                    If commandId - 505 < 10 Then
+                        sequenceFSName = "0" + (commandId - 505).ToString
                     End If
-                    If idx >= 10 Then
-                        sequenceFSName = (idx).ToString
+                    If commandId - 505 >= 10 Then
+                        sequenceFSName = (commandId - 505).ToString
                     End If
                     ' commandValue can only be 0, 2, 4 or 6 (repeat adds 2, reverse adds 4), so it
                     ' always takes the zero-padded form. Repeat and reverse together give "06".

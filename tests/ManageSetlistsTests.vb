@@ -57,6 +57,24 @@ Public Class ManageSetlistsTests
     End Sub
 
     <Fact>
+    Public Sub AnEmptyLibraryOrSetListAndASingleSongKeepTheSetListWhole()
+        Dim main As frm_MainForm = StartProgram()
+        Dim setlists As frm_ManageSetlists = Open(Of frm_ManageSetlists)(AddressOf main.btn_ManageSetlists.PerformClick)
+        setlists.btn_NewSetlist.PerformClick()
+        ClickOn(setlists.dgrid_SetlistSongs)
+        setlists.btn_AddToSetlist.PerformClick()
+        Assert.Equal(0, setlists.dgrid_SetlistSongs.RowCount)
+        Assert.False(setlists.btn_RemoveFromSetlist.Enabled)
+
+        WriteSetlist("Solo", WriteSong("One", "a.chb"))
+        setlists = Open(Of frm_ManageSetlists)(AddressOf main.btn_ManageSetlists.PerformClick)
+        setlists.combo_SetlistList.SelectedIndex = 0
+        Assert.False(setlists.btn_MoveSongDown.Enabled)
+        ClickRow(setlists.dgrid_SetlistSongs, 0)
+        Assert.False(setlists.btn_MoveSongUp.Enabled)
+    End Sub
+
+    <Fact>
     Public Sub SaveWritesTheSetList()
         Dim one As String = WriteSong("One", "a.chb")
         Dim two As String = WriteSong("Two", "b.chb")
@@ -64,6 +82,10 @@ Public Class ManageSetlistsTests
         setlists.btn_NewSetlist.PerformClick()
         AddSong(setlists, 1)
         AddSong(setlists, 0)
+        Answer("Cancel")
+        setlists.btn_SaveSetlist.PerformClick()
+        Assert.False(File.Exists(Path.Combine(SetlistFolder, "New Setlist.set")))
+        Assert.True(setlists.btn_SaveSetlist.Enabled)
 
         setlists.btn_SaveSetlist.PerformClick()
 

@@ -63,6 +63,10 @@ Public Class ManageSongsTests
         songs.dgrid_SongList.Rows(1).Cells(3).Value = True
         songs.dgrid_SongList.Rows(2).Cells(3).Value = True
         songs.dgrid_SongList.Rows(3).Cells(4).Value = True
+        Answer("Cancel")
+        songs.btn_SaveSong.PerformClick()
+        Assert.False(File.Exists(Path.Combine(SongFolder, "Encore.sng")))
+        Assert.True(songs.btn_SaveSong.Enabled)
 
         songs.btn_SaveSong.PerformClick()
 
@@ -78,6 +82,25 @@ Public Class ManageSongsTests
         Assert.Equal({"1", "2", "2", "3"}, sections.<order>.Select(Function(e) e.Value))
         Assert.Equal({"Encore"}, Column(songs.dgrid_SongTitles, 0))
         Assert.False(songs.btn_SaveSong.Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub UpAndDownKeepASectionThatCannotMove()
+        WriteSong("Ballad", "slow.chb")
+        WriteSong("Duet", "one.chb", "two.chb")
+        Dim songs As frm_ManageSongs = OpenManageSongs()
+
+        ClickRow(songs.dgrid_SongTitles, 0)
+        Assert.False(songs.btn_SectionDown.Enabled)
+        ClickRow(songs.dgrid_SongList, 0)
+        Assert.False(songs.btn_SectionUp.Enabled)
+
+        ClickRow(songs.dgrid_SongTitles, 1)
+        ClickRow(songs.dgrid_SongList, 0)
+        songs.btn_SectionRemove.PerformClick()
+        songs.btn_SectionDown.PerformClick()
+        Assert.Equal({"two.chb"}, Column(songs.dgrid_SongList, 0))
+        Assert.False(songs.btn_SectionDown.Enabled)
     End Sub
 
     <Fact>
@@ -111,7 +134,7 @@ Public Class ManageSongsTests
 
     <Fact>
     Public Sub PreviewPlaysTheClickedSectionAndThenTheNextParallelRun()
-        Dim song As String = WriteSong("Ballad", "a.chb repeat", "b.chb parallel", "c.chb parallel reverse", "d.chb")
+        Dim song As String = WriteSong("Ballad", "a.chb repeat", "b.wav parallel", "c.chb parallel", "d.chb parallel reverse", "e.chb")
         Dim songs As frm_ManageSongs = OpenManageSongs()
         ClickRow(songs.dgrid_SongTitles, 0)
         ClickOn(songs.chk_Preview)
@@ -122,10 +145,10 @@ Public Class ManageSongsTests
         Dim chase = Function(name As String) Path.Combine(Media, name)
         Dim loadAll As IEnumerable(Of String) = Enumerable.Range(525, 20).Select(Function(command) "FreeStyler command " & command & " 255")
         Assert.Equal(loadAll.Concat({"FreeStyler message 5 00" & chase("a.chb"), "FreeStyler message 6 0002", "FreeStyler message 7 0000", "FreeStyler command 505 255"}).Concat(loadAll).Concat({
-                     "FreeStyler message 5 00" & chase("b.chb"), "FreeStyler message 6 0000", "FreeStyler message 7 0000", "FreeStyler command 505 255",
-                     "FreeStyler message 5 01" & chase("c.chb"), "FreeStyler message 6 0104", "FreeStyler message 7 0000", "FreeStyler command 506 255"}),
+                     "FreeStyler message 5 00" & chase("c.chb"), "FreeStyler message 6 0000", "FreeStyler message 7 0000", "FreeStyler command 505 255",
+                     "FreeStyler message 5 01" & chase("d.chb"), "FreeStyler message 6 0104", "FreeStyler message 7 0000", "FreeStyler command 506 255"}),
                      FreeStylerLines())
-        Assert.Equal({1, 2}, SelectedRows(songs.dgrid_SongList))
+        Assert.Equal({1, 2, 3}, SelectedRows(songs.dgrid_SongList))
     End Sub
 
     <Fact>
