@@ -351,12 +351,10 @@ Public Class frm_Settings
     ''' later note reaches the closed window.
     ''' </summary>
     Private Sub frm_Settings_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles MyBase.FormClosed
-        If btn_NextSectionStop.Enabled Or btn_PreviousSectionStop.Enabled Or btn_NextSongStop.Enabled Or btn_BlackOutStop.Enabled Then
-            Dim device As Midi.InputDevice = Midi.InputDevice.InstalledDevices.Item(combo_MidiDevices.SelectedIndex)
-            device.StopReceiving()
-            device.Close()
-            device.RemoveAllEventHandlers()
-        End If
+        If btn_NextSectionStop.Enabled Then btn_NextSectionStop_Click(sender, e)
+        If btn_PreviousSectionStop.Enabled Then btn_PreviousSectionStop_Click(sender, e)
+        If btn_NextSongStop.Enabled Then btn_NextSongStop_Click(sender, e)
+        If btn_BlackOutStop.Enabled Then btn_BlackOutStop_Click(sender, e)
     End Sub
 
     Private Sub btn_Cancel_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btn_Cancel.Click
