@@ -622,9 +622,9 @@ Public Class frm_ManageSongs
 
         If chk_UseMidi.Checked Then
 
-            ' MIDI is used only when the registry flag useMidi is set and at least one input
-            ' device exists. deviceId indexes InstalledDevices directly.
-            If useMidi And Midi.InputDevice.InstalledDevices.Count > 0 Then
+            ' MIDI is used only when the registry flag useMidi is set and the input device at
+            ' deviceId exists. deviceId indexes InstalledDevices directly.
+            If useMidi And Midi.InputDevice.InstalledDevices.Count > My.Computer.Registry.GetValue(basekey, "deviceId", 0) Then
                 Dim activeMidiDevice As String = My.Computer.Registry.GetValue(basekey, "activeMidiDevice", "")
                 'default is 0
                 Dim deviceId As Integer = My.Computer.Registry.GetValue(basekey, "deviceId", 0)
@@ -653,7 +653,7 @@ Public Class frm_ManageSongs
 
         Else
             'The user is disabling the MIDI sumarizer
-            If useMidi And Midi.InputDevice.InstalledDevices.Count > 0 Then
+            If useMidi And Midi.InputDevice.InstalledDevices.Count > My.Computer.Registry.GetValue(basekey, "deviceId", 0) Then
                 Dim activeMidiDevice As String = My.Computer.Registry.GetValue(basekey, "activeMidiDevice", "")
                 'default is 0
                 Dim deviceId As Integer = My.Computer.Registry.GetValue(basekey, "deviceId", 0)

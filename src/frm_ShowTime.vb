@@ -451,7 +451,9 @@ Public Class frm_ShowTime
         ' The button text is the show state: "Start Show" means the show is stopped.
         If btnText.Equals("Start Show") Then
 
-            If useMidi And Midi.InputDevice.InstalledDevices.Count > 0 Then
+            ' With fewer devices than the stored index, the saved device is missing and the show
+            ' runs without MIDI.
+            If useMidi And Midi.InputDevice.InstalledDevices.Count > My.Computer.Registry.GetValue(regPath, "deviceId", 0) Then
 
 
                 Dim activeDeviceName As String = My.Computer.Registry.GetValue(regPath, "activeMidiDevice", "")
@@ -518,7 +520,7 @@ Public Class frm_ShowTime
             Me.btn_PreviousSection.Enabled = False
             Me.dgrid_Songs.ClearSelection()
             Me.dgrid_Sections.Rows.Clear()
-            If useMidi And Midi.InputDevice.InstalledDevices.Count > 0 Then
+            If useMidi And Midi.InputDevice.InstalledDevices.Count > My.Computer.Registry.GetValue(regPath, "deviceId", 0) Then
 
                 ' regPath is still the root key here, because only the Start branch switches it to
                 ' the device subkey.

@@ -165,6 +165,10 @@ Public Class ManageSongsTests
         Pump(Function() FreeStylerLines().Length > 20)
 
         Assert.Contains("FreeStyler message 5 00" & Path.Combine(Media, "a.chb"), FreeStylerLines())
+        ClickOn(songs.chk_UseMidi)
+        File.Delete(Path.Combine(MidiFolder, "Pads"))
+        ClickOn(songs.chk_UseMidi)
+        Assert.Equal({"No MIDI devices found."}, Messages)
     End Sub
 
 End Class

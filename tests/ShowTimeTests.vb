@@ -104,6 +104,14 @@ Public Class ShowTimeTests
         Assert.False(pads.IsOpen OrElse pads.IsReceiving)
         Assert.False(show.btn_NextSection.Enabled OrElse show.btn_PreviousSection.Enabled OrElse show.btn_BlackOut.Enabled)
         Assert.Equal("Start Show", show.btn_StartStopShow.Text)
+
+        File.Delete(Path.Combine(MidiFolder, "Pads"))
+        Messages.Clear()
+        show.btn_StartStopShow.PerformClick()
+        Assert.Equal({"No MIDI devices found."}, Messages)
+        Assert.Equal("Stop Show", show.btn_StartStopShow.Text)
+        show.btn_StartStopShow.PerformClick()
+        Assert.Equal("Start Show", show.btn_StartStopShow.Text)
     End Sub
 
     <Fact>
