@@ -562,11 +562,12 @@ Public Class frm_ManageSongs
                     ' The two-digit prefix is the slot that this chase's command runs: "00" for 505,
                     ' "01" for 506. A group of a wav followed by a chase sends the chase with
                     ' prefix "00".
-                    If commandId - 505 < 10 Then
-                        sequenceFSName = "0" + (commandId - 505).ToString
+                    Dim slot As Integer = commandId - 505
+                    If slot < 10 Then
+                        sequenceFSName = "0" + (slot).ToString
                     End If
-                    If commandId - 505 >= 10 Then
-                        sequenceFSName = (commandId - 505).ToString
+                    If slot >= 10 Then
+                        sequenceFSName = (slot).ToString
                     End If
                     ' commandValue can only be 0, 2, 4 or 6 (repeat adds 2, reverse adds 4), so it
                     ' always takes the zero-padded form. Repeat and reverse together give "06".
@@ -619,15 +620,15 @@ Public Class frm_ManageSongs
 
         Dim basekey As String = "HKEY_CURRENT_USER\Software\Jalrinia_Ltd\ShowTime\"
         Dim useMidi As Boolean = My.Computer.Registry.GetValue(basekey, "useMidi", False)
+        'default is 0
+        Dim deviceId As Integer = My.Computer.Registry.GetValue(basekey, "deviceId", 0)
 
         If chk_UseMidi.Checked Then
 
             ' MIDI is used only when the registry flag useMidi is set and the input device at
             ' deviceId exists. deviceId indexes InstalledDevices directly.
-            If useMidi And Midi.InputDevice.InstalledDevices.Count > My.Computer.Registry.GetValue(basekey, "deviceId", 0) Then
+            If useMidi And Midi.InputDevice.InstalledDevices.Count > deviceId Then
                 Dim activeMidiDevice As String = My.Computer.Registry.GetValue(basekey, "activeMidiDevice", "")
-                'default is 0
-                Dim deviceId As Integer = My.Computer.Registry.GetValue(basekey, "deviceId", 0)
                 ' Device-specific settings live in a subkey named by activeMidiDevice under the
                 ' base key.
                 basekey = "HKEY_CURRENT_USER\Software\Jalrinia_Ltd\ShowTime\" & activeMidiDevice & "\"
@@ -653,10 +654,8 @@ Public Class frm_ManageSongs
 
         Else
             'The user is disabling the MIDI sumarizer
-            If useMidi And Midi.InputDevice.InstalledDevices.Count > My.Computer.Registry.GetValue(basekey, "deviceId", 0) Then
+            If useMidi And Midi.InputDevice.InstalledDevices.Count > deviceId Then
                 Dim activeMidiDevice As String = My.Computer.Registry.GetValue(basekey, "activeMidiDevice", "")
-                'default is 0
-                Dim deviceId As Integer = My.Computer.Registry.GetValue(basekey, "deviceId", 0)
                 Dim rawDevice As Midi.InputDevice = Midi.InputDevice.InstalledDevices(deviceId)
                 If rawDevice.IsReceiving Then
                     rawDevice.StopReceiving()

@@ -448,18 +448,17 @@ Public Class frm_ShowTime
         Dim btnText As String = Me.btn_StartStopShow.Text
         Dim regPath As String = "HKEY_CURRENT_USER\Software\Jalrinia_Ltd\ShowTime\"
         Dim useMidi As Boolean = My.Computer.Registry.GetValue(regPath, "useMidi", False)
+        ' The device is opened by its stored index into InstalledDevices, not by its name.
+        Dim deviceId As Integer = My.Computer.Registry.GetValue(regPath, "deviceId", 0)
         ' The button text is the show state: "Start Show" means the show is stopped.
         If btnText.Equals("Start Show") Then
 
             ' With fewer devices than the stored index, the saved device is missing and the show
             ' runs without MIDI.
-            If useMidi And Midi.InputDevice.InstalledDevices.Count > My.Computer.Registry.GetValue(regPath, "deviceId", 0) Then
+            If useMidi And Midi.InputDevice.InstalledDevices.Count > deviceId Then
 
 
                 Dim activeDeviceName As String = My.Computer.Registry.GetValue(regPath, "activeMidiDevice", "")
-                ' The device is opened by its stored index into InstalledDevices, not by
-                ' activeDeviceName.
-                Dim deviceId As Integer = My.Computer.Registry.GetValue(regPath, "deviceId", 0)
                 ' Trigger mappings are kept in a subkey named after the active device.
                 regPath = "HKEY_CURRENT_USER\Software\Jalrinia_Ltd\ShowTime\" + activeDeviceName + "\"
                 Dim nextSectionTrigger As String = My.Computer.Registry.GetValue(regPath, "nextSection", "")
@@ -520,12 +519,11 @@ Public Class frm_ShowTime
             Me.btn_PreviousSection.Enabled = False
             Me.dgrid_Songs.ClearSelection()
             Me.dgrid_Sections.Rows.Clear()
-            If useMidi And Midi.InputDevice.InstalledDevices.Count > My.Computer.Registry.GetValue(regPath, "deviceId", 0) Then
+            If useMidi And Midi.InputDevice.InstalledDevices.Count > deviceId Then
 
                 ' regPath is still the root key here, because only the Start branch switches it to
                 ' the device subkey.
                 Dim activeDeviceName As String = My.Computer.Registry.GetValue(regPath, "activeMidiDevice", "")
-                Dim deviceId As Integer = My.Computer.Registry.GetValue(regPath, "deviceId", 0)
                 Dim device As Midi.InputDevice = Midi.InputDevice.InstalledDevices(deviceId)
                 If device.IsReceiving Then
                     device.StopReceiving()
