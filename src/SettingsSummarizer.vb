@@ -100,9 +100,7 @@ Public Class SettingsSummarizer
         ' calling thread to the thread ID of the creating thread.
         ' If these threads are different, it returns true.
         If callerInstance.txt_PreviousSection.InvokeRequired Then
-            ' Any delegate with a single string parameter fits here, so the next-section delegate
-            ' type can call this setter.
-            Dim d As New SetNextSectionTextCallback(AddressOf SetPreviousSectionText)
+            Dim d As New SetPreviousSectionTextCallback(AddressOf SetPreviousSectionText)
             callerInstance.Invoke(d, New Object() {[text]})
         Else
             callerInstance.txt_PreviousSection.Text = [text]

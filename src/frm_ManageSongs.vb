@@ -319,7 +319,7 @@ Public Class frm_ManageSongs
         End If
     End Sub
 
-    Private Sub dgrid_SongList_SongNameChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dgrid_SongList.CellValueChanged
+    Private Sub dgrid_SongList_CellValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dgrid_SongList.CellValueChanged
         btn_SaveSong.Enabled = True
     End Sub
 
@@ -327,7 +327,7 @@ Public Class frm_ManageSongs
     ''' A checkbox edit raises CellValueChanged only after the cell is committed, so this handler
     ''' catches a checkbox click right away.
     ''' </summary>
-    Private Sub dgrid_SongList_SongRepeatChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dgrid_SongList.CurrentCellDirtyStateChanged
+    Private Sub dgrid_SongList_CurrentCellDirtyStateChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dgrid_SongList.CurrentCellDirtyStateChanged
         btn_SaveSong.Enabled = True
     End Sub
 
@@ -335,7 +335,7 @@ Public Class frm_ManageSongs
     ''' Fires when the Modified flag flips, so it reacts to the first edit rather than to every
     ''' keystroke.
     ''' </summary>
-    Private Sub txtSongName_SongNameChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtSongName.ModifiedChanged
+    Private Sub txtSongName_ModifiedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtSongName.ModifiedChanged
         btn_SaveSong.Enabled = True
     End Sub
 
@@ -362,15 +362,15 @@ Public Class frm_ManageSongs
             If parallelValue.Equals("True") Then
                 'Find how many parallel sequences and play
                 For idx = selectedRow To 0 Step -1
-                    Dim placeholder As String = CStr(dgrid_SongList.Item(3, idx).Value)
-                    If placeholder.Equals("False") Then
+                    Dim rowParallel As String = dgrid_SongList.Item(3, idx).Value
+                    If rowParallel.Equals("False") Then
                         Exit For
                     End If
                 Next
                 parallelStart = idx + 1
                 For idx = selectedRow To dgrid_SongList.Rows.Count - 1 Step 1
-                    Dim placeholder As String = CStr(dgrid_SongList.Item(3, idx).Value)
-                    If placeholder.Equals("False") Then
+                    Dim rowParallel As String = dgrid_SongList.Item(3, idx).Value
+                    If rowParallel.Equals("False") Then
                         Exit For
                     End If
                 Next
@@ -430,8 +430,8 @@ Public Class frm_ManageSongs
             If parallelValue.Equals("True") Then
                 'Find how many parallel sequences and play
                 For idx = parallelStart To dgrid_SongList.Rows.Count - 1 Step 1
-                    Dim placeholder As String = CStr(dgrid_SongList.Item(3, idx).Value)
-                    If placeholder.Equals("False") Then
+                    Dim rowParallel As String = dgrid_SongList.Item(3, idx).Value
+                    If rowParallel.Equals("False") Then
                         Exit For
                     End If
                 Next
@@ -475,8 +475,8 @@ Public Class frm_ManageSongs
                 If parallelValue.Equals("True") Then
                     'Find how many parallel sequences and play
                     For idx = parallelStart To dgrid_SongList.Rows.Count - 1 Step 1
-                        Dim placeholder As String = CStr(dgrid_SongList.Item(3, idx).Value)
-                        If placeholder.Equals("False") Then
+                        Dim rowParallel As String = dgrid_SongList.Item(3, idx).Value
+                        If rowParallel.Equals("False") Then
                             Exit For
                         End If
                     Next
@@ -520,8 +520,8 @@ Public Class frm_ManageSongs
         ' Advances once per chase actually sent, so the first chase uses 505 and the second 506.
         ' Wav slots do not use up an id.
         Dim commandId As Integer = 505
-        Dim sequenceBrosName As String = ""
-        Dim sequenceFSName As String = ""
+        Dim paddedOptions As String = ""
+        Dim paddedSlot As String = ""
         Dim idx As Integer
 
         'init variables
@@ -549,12 +549,12 @@ Public Class frm_ManageSongs
                     My.Computer.Audio.Play(sequence)
                 End If
                 If sequence.Contains(".chb") Then
-                    Dim commandValue As Integer = 0
+                    Dim options As Integer = 0
                     If repeat.Equals("True") Then
-                        commandValue += 2
+                        options += 2
                     End If
                     If reverseValue.Equals("True") Then
-                        commandValue += 4
+                        options += 4
                     End If
                     ' Only this exact folder prefix is removed. A chase stored elsewhere is sent
                     ' with its full path.
@@ -564,27 +564,27 @@ Public Class frm_ManageSongs
                     ' prefix "00".
                     Dim slot As Integer = commandId - 505
                     If slot < 10 Then
-                        sequenceFSName = "0" + (slot).ToString
+                        paddedSlot = "0" + slot.ToString
                     End If
                     If slot >= 10 Then
-                        sequenceFSName = (slot).ToString
+                        paddedSlot = slot.ToString
                     End If
-                    ' commandValue can only be 0, 2, 4 or 6 (repeat adds 2, reverse adds 4), so it
+                    ' options can only be 0, 2, 4 or 6 (repeat adds 2, reverse adds 4), so it
                     ' always takes the zero-padded form. Repeat and reverse together give "06".
-                    If commandValue < 10 Then
-                        sequenceBrosName = "0" + (commandValue).ToString
+                    If options < 10 Then
+                        paddedOptions = "0" + options.ToString
                     Else
-                        sequenceBrosName = (commandValue).ToString
+                        paddedOptions = options.ToString
                     End If
 
                     ' Example: slot 1 holding a chase named intro.chb with repeat and reverse set
                     ' sends "01intro.chb" here and "0106" on the next line.
-                    Dim strArray() As Byte = StrToByteArray(sequenceFSName + sequence)
-                    Dim strParallels() As Byte = StrToByteArray(sequenceFSName + sequenceBrosName)
+                    Dim lineBytes() As Byte = StrToByteArray(paddedSlot + sequence)
+                    Dim optionBytes() As Byte = StrToByteArray(paddedSlot + paddedOptions)
                     ' Each chase sends its name message, then its flag message, then a fixed
                     ' "0000" message, and only then its command. Keep that order for every chase.
-                    sender.sendMessageFunction(strArray, 5)
-                    sender.sendMessageFunction(strParallels, 6)
+                    sender.sendMessageFunction(lineBytes, 5)
+                    sender.sendMessageFunction(optionBytes, 6)
 
                     sender.sendMessageFunction(StrToByteArray("0000"), 7)
                     sender.sendCommandFunction(commandId, 255)
@@ -646,7 +646,7 @@ Public Class frm_ManageSongs
 
                 rawDevice.Open()
                 rawDevice.StartReceiving(Nothing)
-                Dim sendsignals As New PreviewSummarizer(rawDevice)
+                Dim summarizer As New PreviewSummarizer(rawDevice)
 
             Else
                 MsgBox("No MIDI devices found.")

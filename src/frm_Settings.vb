@@ -186,7 +186,7 @@ Public Class frm_Settings
 
     End Sub
 
-    Private Sub btn_NextSection_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btn_NextSectionListen.Click
+    Private Sub btn_NextSectionListen_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btn_NextSectionListen.Click
 
         'disable widgets and unsaved buttons
         btn_NextSectionListen.Enabled = False
@@ -216,7 +216,7 @@ Public Class frm_Settings
 
     End Sub
 
-    Private Sub btn_PreviousSection_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btn_PreviousSectionListen.Click
+    Private Sub btn_PreviousSectionListen_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btn_PreviousSectionListen.Click
         btn_NextSectionListen.Enabled = False
         btn_PreviousSectionListen.Enabled = False
         btn_PreviousSectionStop.Enabled = True
@@ -235,7 +235,7 @@ Public Class frm_Settings
         Dim listener As New SettingsSummarizer(device, Me)
 
     End Sub
-    Private Sub btn_NextSong_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btn_NextSongListen.Click
+    Private Sub btn_NextSongListen_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btn_NextSongListen.Click
         btn_NextSectionListen.Enabled = False
         btn_PreviousSectionListen.Enabled = False
         btn_NextSongListen.Enabled = False
@@ -254,7 +254,7 @@ Public Class frm_Settings
         Dim listener As New SettingsSummarizer(device, Me)
     End Sub
 
-    Private Sub btn_BlackOut_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btn_BlackOutListen.Click
+    Private Sub btn_BlackOutListen_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btn_BlackOutListen.Click
         btn_NextSectionListen.Enabled = False
         btn_PreviousSectionListen.Enabled = False
         btn_NextSongListen.Enabled = False

@@ -621,8 +621,8 @@ Public Class frm_ShowTime
                 ' row exists, the loop ends with endRow = Count, and the minus 1 makes that the
                 ' last row. Example: True, True, False gives rows 0–1.
                 For endRow = startRow To Me.dgrid_Sections.Rows.Count - 1
-                    Dim noParallel As Object = Me.dgrid_Sections.Item(3, endRow).Value
-                    If noParallel.Equals("False") Then
+                    Dim rowParallel As Object = Me.dgrid_Sections.Item(3, endRow).Value
+                    If rowParallel.Equals("False") Then
                         Exit For
                     End If
                 Next
@@ -681,8 +681,8 @@ Public Class frm_ShowTime
                     Dim endRow = 0
                     If parallel.Equals("True") Then
                         For endRow = startRow To Me.dgrid_Sections.Rows.Count - 1
-                            Dim noParallel As Object = Me.dgrid_Sections.Item(3, endRow).Value
-                            If noParallel.Equals("False") Then
+                            Dim rowParallel As Object = Me.dgrid_Sections.Item(3, endRow).Value
+                            If rowParallel.Equals("False") Then
                                 Exit For
                             End If
                         Next
@@ -714,8 +714,8 @@ Public Class frm_ShowTime
                 Dim endRow = 0
                 If parallel.Equals("True") Then
                     For endRow = startRow To Me.dgrid_Sections.Rows.Count - 1
-                        Dim noParallel As Object = Me.dgrid_Sections.Item(3, endRow).Value
-                        If noParallel.Equals("False") Then
+                        Dim rowParallel As Object = Me.dgrid_Sections.Item(3, endRow).Value
+                        If rowParallel.Equals("False") Then
                             Exit For
                         End If
                     Next
