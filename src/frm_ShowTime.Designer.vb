@@ -31,8 +31,8 @@ Partial Class frm_ShowTime
         Me.dgrid_Sections = New System.Windows.Forms.DataGridView()
         Me.col_SequenceName = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.col_SequenceFile = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.col_Repeat = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.col_Parallel = New System.Windows.Forms.DataGridViewTextBoxColumn()
-        Me.col_Loop = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.col_Reverse = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.btn_PreviousSection = New System.Windows.Forms.Button()
         Me.btn_NextSection = New System.Windows.Forms.Button()
@@ -105,7 +105,7 @@ Partial Class frm_ShowTime
         Me.dgrid_Sections.AllowUserToDeleteRows = False
         Me.dgrid_Sections.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
         Me.dgrid_Sections.ColumnHeadersVisible = False
-        Me.dgrid_Sections.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.col_SequenceName, Me.col_SequenceFile, Me.col_Parallel, Me.col_Loop, Me.col_Reverse})
+        Me.dgrid_Sections.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.col_SequenceName, Me.col_SequenceFile, Me.col_Repeat, Me.col_Parallel, Me.col_Reverse})
         Me.dgrid_Sections.Location = New System.Drawing.Point(318, 87)
         Me.dgrid_Sections.Name = "dgrid_Sections"
         Me.dgrid_Sections.ReadOnly = True
@@ -127,19 +127,19 @@ Partial Class frm_ShowTime
         Me.col_SequenceFile.ReadOnly = True
         Me.col_SequenceFile.Visible = False
         '
+        'col_Repeat
+        '
+        Me.col_Repeat.HeaderText = "Parallel"
+        Me.col_Repeat.Name = "col_Repeat"
+        Me.col_Repeat.ReadOnly = True
+        Me.col_Repeat.Visible = False
+        '
         'col_Parallel
         '
-        Me.col_Parallel.HeaderText = "Parallel"
+        Me.col_Parallel.HeaderText = "Loop"
         Me.col_Parallel.Name = "col_Parallel"
         Me.col_Parallel.ReadOnly = True
         Me.col_Parallel.Visible = False
-        '
-        'col_Loop
-        '
-        Me.col_Loop.HeaderText = "Loop"
-        Me.col_Loop.Name = "col_Loop"
-        Me.col_Loop.ReadOnly = True
-        Me.col_Loop.Visible = False
         '
         'col_Reverse
         '
@@ -252,8 +252,8 @@ Partial Class frm_ShowTime
     Friend WithEvents lbl_SongSections As System.Windows.Forms.Label
     Friend WithEvents col_SequenceName As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents col_SequenceFile As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents col_Repeat As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents col_Parallel As System.Windows.Forms.DataGridViewTextBoxColumn
-    Friend WithEvents col_Loop As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents col_Reverse As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents btn_PreviousSong As System.Windows.Forms.Button
 

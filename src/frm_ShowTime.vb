@@ -29,7 +29,6 @@ Public Class frm_ShowTime
         Me.btn_BlackOut.Enabled = False
         Me.btn_NextSection.Enabled = False
         Me.btn_PreviousSection.Enabled = False
-        Me.btn_NextSection.Enabled = False
         Me.btn_UseSetlist.Enabled = False
         Me.btn_NextSong.Enabled = False
         Me.btn_PreviousSong.Enabled = False
@@ -212,9 +211,9 @@ Public Class frm_ShowTime
 
         Dim setlistName As String = Me.combo_SetLists.SelectedItem
         Dim setListPath As String = My.Computer.Registry.GetValue(regPath, "SetlistPath", "C:\ShowTime\")
-        ' songFound is set whenever a problem is reported; any reported problem stops the song
+        ' problemFound is set whenever a problem is reported; any reported problem stops the song
         ' list from loading.
-        Dim songFound As Boolean = False
+        Dim problemFound As Boolean = False
         Dim parallelUsed As Boolean = False
         Dim songCount As Integer = 0
         If (Not String.IsNullOrEmpty(setlistName)) Then
@@ -268,7 +267,7 @@ Public Class frm_ShowTime
                                                 ' is checked here. Its content is not read until the
                                                 ' song is played.
                                                 If Not My.Computer.FileSystem.FileExists(sectionFile) Then
-                                                    songFound = True
+                                                    problemFound = True
                                                     MsgBox("Sequence file '" + sectionFile + "' is missing")
                                                 End If
                                             End If
@@ -288,28 +287,28 @@ Public Class frm_ShowTime
                                     End While
                                 End Using
                             Else
-                                songFound = True
+                                problemFound = True
                                 MsgBox("Song file '" + file + "' is missing")
                             End If
                         End If
                     End While
                 End Using
                 If songCount = 0 Then
-                    songFound = True
+                    problemFound = True
                     MsgBox("Set list '" + setlistName + "' has no songs")
                 End If
             Else
-                songFound = True
+                problemFound = True
                 MsgBox("Set list file name is null")
             End If
         Else
-            songFound = True
+            problemFound = True
             MsgBox("Set list name is null")
         End If
 
 
         FileClose()
-        If Not songFound Then
+        If Not problemFound Then
             readSongList(setFileName)
             Me.btn_StartStopShow.Enabled = True
         End If
@@ -323,7 +322,7 @@ Public Class frm_ShowTime
     ''' the first song's sections.
     ''' </summary>
     Private Sub readSongList(setListFile As String)
-        Dim songPath As String = ""
+        Dim songTitle As String = ""
         Dim songFile As String = ""
 
         Me.dgrid_Songs.Rows.Clear()
@@ -335,7 +334,7 @@ Public Class frm_ShowTime
 
                     songReader.MoveToContent()
                     If songReader.Name.Equals("name") Then
-                        songPath = songReader.ReadElementContentAsString()
+                        songTitle = songReader.ReadElementContentAsString()
 
                     End If
                     If songReader.Name.Equals("file") Then
@@ -343,10 +342,10 @@ Public Class frm_ShowTime
                     End If
                     ' Name and file build up over several reads; a row is added once both are set,
                     ' then both are cleared for the next song.
-                    If Not String.IsNullOrEmpty(songPath) And Not String.IsNullOrEmpty(songFile) Then
+                    If Not String.IsNullOrEmpty(songTitle) And Not String.IsNullOrEmpty(songFile) Then
 
-                        Me.dgrid_Songs.Rows.Add(songPath, songFile)
-                        songPath = ""
+                        Me.dgrid_Songs.Rows.Add(songTitle, songFile)
+                        songTitle = ""
                         songFile = ""
                     End If
                 End While
@@ -363,10 +362,9 @@ Public Class frm_ShowTime
 
     ''' <summary>
     ''' Section grid columns are, by index: 0 name, 1 file, 2 repeat, 3 parallel, 4 reverse.
-    ''' nextSection and getSequences read them by these indexes, whatever the designer column names
-    ''' say.
+    ''' nextSection and getSequences read them by these indexes.
     ''' </summary>
-    Private Sub readSectionList(sectionFile As String)
+    Private Sub readSectionList(songFile As String)
 
         Dim sectionName As String = ""
         Dim sequenceFile As String = ""
@@ -375,7 +373,7 @@ Public Class frm_ShowTime
         Dim reverse As String = ""
         Me.dgrid_Sections.Rows.Clear()
         Me.dgrid_Sections.Enabled = True
-        Using sectionReader As XmlReader = XmlReader.Create(sectionFile)
+        Using sectionReader As XmlReader = XmlReader.Create(songFile)
 
             While sectionReader.Read
 
@@ -748,21 +746,21 @@ Public Class frm_ShowTime
     Private Function getSequences(startRow As Integer, endRow As Integer) As Array
 
 
-        Dim Sequences(4, 25) As [String]
+        Dim sequences(4, 25) As String
         Dim i As Integer = 0
         For row = startRow To endRow
-            Dim sectionName As Object = Me.dgrid_Sections.Item(1, row).Value
+            Dim sectionFile As Object = Me.dgrid_Sections.Item(1, row).Value
             Dim sectionRepeat As String = Me.dgrid_Sections.Item(2, row).Value
             Dim sectionParallel As String = Me.dgrid_Sections.Item(3, row).Value
             Dim sectionReverse As String = Me.dgrid_Sections.Item(4, row).Value
-            Sequences(0, i) = sectionName
-            Sequences(1, i) = sectionRepeat
-            Sequences(2, i) = sectionParallel
-            Sequences(3, i) = sectionReverse
+            sequences(0, i) = sectionFile
+            sequences(1, i) = sectionRepeat
+            sequences(2, i) = sectionParallel
+            sequences(3, i) = sectionReverse
             i = i + 1
         Next
 
-        Return Sequences
+        Return sequences
     End Function
 
     ''' <summary>
@@ -771,7 +769,7 @@ Public Class frm_ShowTime
     ''' </summary>
     Private Sub playSequence(sequenceData As Array)
 
-        Dim paddedRow As String = ""
+        Dim paddedSlot As String = ""
         Dim paddedOptions As String = ""
         Dim sequenceFilePath As String = ""
         Dim sequenceRepeat As String = ""
@@ -824,10 +822,10 @@ Public Class frm_ShowTime
                     ' 506, so a sound before it in the run takes no slot.
                     Dim slot As Integer = commandRunSingle - 505
                     If slot < 10 Then
-                        paddedRow = "0" + slot.ToString()
+                        paddedSlot = "0" + slot.ToString()
                     End If
                     If slot >= 10 Then
-                        paddedRow = slot.ToString()
+                        paddedSlot = slot.ToString()
                     End If
                     If options < 10 Then
                         paddedOptions = "0" + options.ToString()
@@ -837,8 +835,8 @@ Public Class frm_ShowTime
 
                     ' Example: slot 3, repeat on, reverse off gives the line "03" + file name and
                     ' the options "0302".
-                    Dim lineBytes As Byte() = StrToByteArray(paddedRow + sequenceFilePath)
-                    Dim optionBytes As Byte() = StrToByteArray(paddedRow + paddedOptions)
+                    Dim lineBytes As Byte() = StrToByteArray(paddedSlot + sequenceFilePath)
+                    Dim optionBytes As Byte() = StrToByteArray(paddedSlot + paddedOptions)
 
                     FreestylerConnection.sender.sendMessageFunction(lineBytes, 5)
                     FreestylerConnection.sender.sendMessageFunction(optionBytes, 6)
@@ -902,15 +900,15 @@ Public Class frm_ShowTime
     Private Sub playLightingSequence(sequenceFile As String, sequenceOptions As Integer)
 
         sequenceFile = Replace(sequenceFile, "C:\FreeStyler\Chases\", "")
-        Dim paddedRow As String = "00"
+        Dim paddedSlot As String = "00"
         Dim paddedOptions As String = ""
         If sequenceOptions < 10 Then
             paddedOptions = "0" + sequenceOptions.ToString()
         Else
             paddedOptions = sequenceOptions.ToString()
         End If
-        Dim lineBytes As Byte() = StrToByteArray(paddedRow + sequenceFile)
-        Dim optionBytes As Byte() = StrToByteArray(paddedRow + paddedOptions)
+        Dim lineBytes As Byte() = StrToByteArray(paddedSlot + sequenceFile)
+        Dim optionBytes As Byte() = StrToByteArray(paddedSlot + paddedOptions)
 
         FreestylerConnection.sender.sendCommandFunction(525, 255)
         FreestylerConnection.sender.sendMessageFunction(lineBytes, 5)
