@@ -24,10 +24,10 @@ Partial Class frm_MainForm
     Private Sub InitializeComponent()
         Me.btn_ManageSongs = New System.Windows.Forms.Button()
         Me.btn_ManageSetlists = New System.Windows.Forms.Button()
-        Me.Button1 = New System.Windows.Forms.Button()
+        Me.btn_ShowTime = New System.Windows.Forms.Button()
         Me.MenuStrip1 = New System.Windows.Forms.MenuStrip()
         Me.SettingsToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ToolStripMenuItem1 = New System.Windows.Forms.ToolStripMenuItem()
+        Me.AboutToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuStrip1.SuspendLayout()
         Me.SuspendLayout()
         '
@@ -49,18 +49,18 @@ Partial Class frm_MainForm
         Me.btn_ManageSetlists.Text = "Manage Setlists"
         Me.btn_ManageSetlists.UseVisualStyleBackColor = True
         '
-        'Button1
+        'btn_ShowTime
         '
-        Me.Button1.Location = New System.Drawing.Point(12, 159)
-        Me.Button1.Name = "Button1"
-        Me.Button1.Size = New System.Drawing.Size(262, 95)
-        Me.Button1.TabIndex = 2
-        Me.Button1.Text = "Show Time!"
-        Me.Button1.UseVisualStyleBackColor = True
+        Me.btn_ShowTime.Location = New System.Drawing.Point(12, 159)
+        Me.btn_ShowTime.Name = "btn_ShowTime"
+        Me.btn_ShowTime.Size = New System.Drawing.Size(262, 95)
+        Me.btn_ShowTime.TabIndex = 2
+        Me.btn_ShowTime.Text = "Show Time!"
+        Me.btn_ShowTime.UseVisualStyleBackColor = True
         '
         'MenuStrip1
         '
-        Me.MenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.SettingsToolStripMenuItem, Me.ToolStripMenuItem1})
+        Me.MenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.SettingsToolStripMenuItem, Me.AboutToolStripMenuItem})
         Me.MenuStrip1.Location = New System.Drawing.Point(0, 0)
         Me.MenuStrip1.Name = "MenuStrip1"
         Me.MenuStrip1.Size = New System.Drawing.Size(292, 24)
@@ -73,18 +73,18 @@ Partial Class frm_MainForm
         Me.SettingsToolStripMenuItem.Size = New System.Drawing.Size(61, 20)
         Me.SettingsToolStripMenuItem.Text = "Settings"
         '
-        'ToolStripMenuItem1
+        'AboutToolStripMenuItem
         '
-        Me.ToolStripMenuItem1.Name = "ToolStripMenuItem1"
-        Me.ToolStripMenuItem1.Size = New System.Drawing.Size(52, 20)
-        Me.ToolStripMenuItem1.Text = "About"
+        Me.AboutToolStripMenuItem.Name = "AboutToolStripMenuItem"
+        Me.AboutToolStripMenuItem.Size = New System.Drawing.Size(52, 20)
+        Me.AboutToolStripMenuItem.Text = "About"
         '
         'frm_MainForm
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(292, 266)
-        Me.Controls.Add(Me.Button1)
+        Me.Controls.Add(Me.btn_ShowTime)
         Me.Controls.Add(Me.btn_ManageSetlists)
         Me.Controls.Add(Me.btn_ManageSongs)
         Me.Controls.Add(Me.MenuStrip1)
@@ -100,9 +100,9 @@ Partial Class frm_MainForm
     End Sub
     Friend WithEvents btn_ManageSongs As System.Windows.Forms.Button
     Friend WithEvents btn_ManageSetlists As System.Windows.Forms.Button
-    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents btn_ShowTime As System.Windows.Forms.Button
     Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
     Friend WithEvents SettingsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AboutToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
 
 End Class

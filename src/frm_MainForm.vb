@@ -72,7 +72,7 @@ Public Class frm_MainForm
         mySetlistWindow.Show()
     End Sub
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+    Private Sub btn_ShowTime_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_ShowTime.Click
         ' Same as above: a second click opens a second ShowTime window, but MIDI notes reach only
         ' the first one found.
         Dim myShowtimeWindow As New frm_ShowTime
@@ -85,7 +85,7 @@ Public Class frm_MainForm
         mySettingsWindow.Show()
     End Sub
 
-    Private Sub ToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem1.Click
+    Private Sub AboutToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AboutToolStripMenuItem.Click
         ' The default instance is shown modally, so the main window stays blocked until the box
         ' closes.
         frm_AboutBox.ShowDialog()

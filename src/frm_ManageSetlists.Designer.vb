@@ -39,7 +39,7 @@ Partial Class frm_ManageSetlists
         Me.Label2 = New System.Windows.Forms.Label()
         Me.btn_MoveSongUp = New System.Windows.Forms.Button()
         Me.btn_MoveSongDown = New System.Windows.Forms.Button()
-        Me.Label3 = New System.Windows.Forms.Label()
+        Me.lbl_SetlistFile = New System.Windows.Forms.Label()
         Me.Label4 = New System.Windows.Forms.Label()
         CType(Me.dgrid_AllSongs, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.dgrid_SetlistSongs, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -203,14 +203,14 @@ Partial Class frm_ManageSetlists
         Me.btn_MoveSongDown.Text = "Down"
         Me.btn_MoveSongDown.UseVisualStyleBackColor = True
         '
-        'Label3
+        'lbl_SetlistFile
         '
-        Me.Label3.AutoSize = True
-        Me.Label3.Location = New System.Drawing.Point(12, 445)
-        Me.Label3.Name = "Label3"
-        Me.Label3.Size = New System.Drawing.Size(0, 13)
-        Me.Label3.TabIndex = 15
-        Me.Label3.Visible = False
+        Me.lbl_SetlistFile.AutoSize = True
+        Me.lbl_SetlistFile.Location = New System.Drawing.Point(12, 445)
+        Me.lbl_SetlistFile.Name = "lbl_SetlistFile"
+        Me.lbl_SetlistFile.Size = New System.Drawing.Size(0, 13)
+        Me.lbl_SetlistFile.TabIndex = 15
+        Me.lbl_SetlistFile.Visible = False
         '
         'Label4
         '
@@ -227,7 +227,7 @@ Partial Class frm_ManageSetlists
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(541, 467)
         Me.Controls.Add(Me.Label4)
-        Me.Controls.Add(Me.Label3)
+        Me.Controls.Add(Me.lbl_SetlistFile)
         Me.Controls.Add(Me.btn_MoveSongDown)
         Me.Controls.Add(Me.btn_MoveSongUp)
         Me.Controls.Add(Me.Label2)
@@ -267,6 +267,6 @@ Partial Class frm_ManageSetlists
     Friend WithEvents setlistSongFilename As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents btn_MoveSongUp As System.Windows.Forms.Button
     Friend WithEvents btn_MoveSongDown As System.Windows.Forms.Button
-    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents lbl_SetlistFile As System.Windows.Forms.Label
     Friend WithEvents Label4 As System.Windows.Forms.Label
 End Class

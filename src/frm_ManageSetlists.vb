@@ -504,9 +504,9 @@ Public Class frm_ManageSetlists
 
         If Not String.IsNullOrEmpty(foundSetlistFilename) Then
 
-            ' The hidden Label3 holds the full path of the loaded setlist file; the Delete button
-            ' reads it from here.
-            Label3.Text = foundSetlistFilename
+            ' The hidden lbl_SetlistFile holds the full path of the loaded setlist file; the Delete
+            ' button reads it from here.
+            lbl_SetlistFile.Text = foundSetlistFilename
             Console.WriteLine("Filename: " & foundSetlistFilename)
 
             Using reader As XmlReader = XmlReader.Create(foundSetlistFilename)
@@ -555,7 +555,7 @@ Public Class frm_ManageSetlists
     Private Sub btn_DeleteSetlist_Click(sender As System.Object, e As System.EventArgs) Handles btn_DeleteSetlist.Click
 
         'get current active row from combo
-        Dim pathOfSetlist As String = Label3.Text
+        Dim pathOfSetlist As String = lbl_SetlistFile.Text
         ' With AllDialogs the user confirms the delete; DoNothing means a cancel returns without
         ' an exception and the reload below still runs.
         My.Computer.FileSystem.DeleteFile(pathOfSetlist, FileIO.UIOption.AllDialogs, FileIO.RecycleOption.SendToRecycleBin, FileIO.UICancelOption.DoNothing)

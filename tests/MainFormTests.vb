@@ -28,7 +28,7 @@ Public Class MainFormTests
                      End Sub)
 
         ' ShowDialog returns only once OK has closed the box.
-        main.ToolStripMenuItem1.PerformClick()
+        main.AboutToolStripMenuItem.PerformClick()
 
         Assert.Equal({"ShowTime", "Version 0.1.0.0", "Jalrinia Ltd"}, labels.Take(3))
         Assert.StartsWith("Runs a band's light show", labels(3))

@@ -8,7 +8,7 @@ Public Class ShowTimeTests
 
     Private Function OpenShowTime() As frm_ShowTime
         If main Is Nothing Then main = StartProgram()
-        Return Open(Of frm_ShowTime)(AddressOf main.Button1.PerformClick)
+        Return Open(Of frm_ShowTime)(AddressOf main.btn_ShowTime.PerformClick)
     End Function
 
     ''' <summary>Saves the MIDI settings, opens Show Time, uses the only set list and starts the show.</summary>
