@@ -205,8 +205,6 @@ Public Class frm_ManageSetlists
     '******************************************************
     '   SUB Enable the up and down buttons 
     Private Sub enable_updown_buttons()
-        Dim selectedRow As DataGridViewRow = dgrid_SetlistSongs.CurrentRow
-
         ' if the row above is not 0 ie then enable up btn
         '         the row below is not the last then enable down btn
         If dgrid_SetlistSongs.CurrentCell.RowIndex > 0 And dgrid_SetlistSongs.CurrentCell.RowIndex < (dgrid_SetlistSongs.Rows.Count() - 1) Then
@@ -465,7 +463,6 @@ Public Class frm_ManageSetlists
 
         setlistNameList = My.Computer.FileSystem.GetFiles(setlistPath, FileIO.SearchOption.SearchTopLevelOnly, "*.set")
 
-        Dim setlistFileName As String = ""
         Dim setlistTitleFromFile As String = ""
         Dim foundSetlistFilename As String = ""
 

@@ -388,7 +388,6 @@ Public Class frm_ManageSongs
     End Sub
 
     Private Sub enable_updown_buttons()
-        Dim row As DataGridViewRow = dgrid_SongList.CurrentRow
         'Move sections up and down
         If dgrid_SongList.CurrentCell.RowIndex > 0 And dgrid_SongList.CurrentCell.RowIndex < dgrid_SongList.Rows.Count - 1 Then
             btn_SectionUp.Enabled = True
@@ -628,11 +627,6 @@ Public Class frm_ManageSongs
             ' MIDI is used only when the registry flag useMidi is set and the input device at
             ' deviceId exists. deviceId indexes InstalledDevices directly.
             If useMidi And Midi.InputDevice.InstalledDevices.Count > deviceId Then
-                Dim activeMidiDevice As String = My.Computer.Registry.GetValue(basekey, "activeMidiDevice", "")
-                ' Device-specific settings live in a subkey named by activeMidiDevice under the
-                ' base key.
-                basekey = "HKEY_CURRENT_USER\Software\Jalrinia_Ltd\ShowTime\" & activeMidiDevice & "\"
-                Dim nextSectionKey As String = My.Computer.Registry.GetValue(basekey, "nextSection", "")
                 Dim rawDevice As Midi.InputDevice = Midi.InputDevice.InstalledDevices(deviceId)
                 ' The device is brought to a closed state with no handlers before reopening, so
                 ' checking the box again does not add a second set of handlers.
@@ -655,7 +649,6 @@ Public Class frm_ManageSongs
         Else
             'The user is disabling the MIDI sumarizer
             If useMidi And Midi.InputDevice.InstalledDevices.Count > deviceId Then
-                Dim activeMidiDevice As String = My.Computer.Registry.GetValue(basekey, "activeMidiDevice", "")
                 Dim rawDevice As Midi.InputDevice = Midi.InputDevice.InstalledDevices(deviceId)
                 If rawDevice.IsReceiving Then
                     rawDevice.StopReceiving()

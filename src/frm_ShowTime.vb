@@ -455,15 +455,6 @@ Public Class frm_ShowTime
             ' runs without MIDI.
             If useMidi And Midi.InputDevice.InstalledDevices.Count > deviceId Then
 
-
-                Dim activeDeviceName As String = My.Computer.Registry.GetValue(regPath, "activeMidiDevice", "")
-                ' Trigger mappings are kept in a subkey named after the active device.
-                regPath = "HKEY_CURRENT_USER\Software\Jalrinia_Ltd\ShowTime\" + activeDeviceName + "\"
-                Dim nextSectionTrigger As String = My.Computer.Registry.GetValue(regPath, "nextSection", "")
-                Dim previousSectionTrigger As String = My.Computer.Registry.GetValue(regPath, "previousSection", "")
-                Dim nextSongTrigger As String = My.Computer.Registry.GetValue(regPath, "nextSong", "")
-                Dim blackOutTrigger As String = My.Computer.Registry.GetValue(regPath, "blackOut", "")
-
                 Dim device As Midi.InputDevice = Midi.InputDevice.InstalledDevices(deviceId)
                 ' Stopping, closing and removing handlers first lets the show be restarted without
                 ' opening an already open device or adding a second set of handlers.
@@ -502,7 +493,6 @@ Public Class frm_ShowTime
 
             readSongSequences()
 
-            Dim currentRowIndex As Integer = Me.dgrid_Songs.CurrentRow.Index
             Dim sectionIndex = Me.dgrid_Sections.CurrentRow.Index
             ' 525 is the first of the commands that playSequence sends before loading chases
             ' (commandLoadSequence).
@@ -519,9 +509,6 @@ Public Class frm_ShowTime
             Me.dgrid_Sections.Rows.Clear()
             If useMidi And Midi.InputDevice.InstalledDevices.Count > deviceId Then
 
-                ' regPath is still the root key here, because only the Start branch switches it to
-                ' the device subkey.
-                Dim activeDeviceName As String = My.Computer.Registry.GetValue(regPath, "activeMidiDevice", "")
                 Dim device As Midi.InputDevice = Midi.InputDevice.InstalledDevices(deviceId)
                 If device.IsReceiving Then
                     device.StopReceiving()
@@ -559,8 +546,6 @@ Public Class frm_ShowTime
         Dim song As Integer = selectedIndex + 1
 
         If selectedIndex < songsSize Then
-            Dim songname As String = Me.dgrid_Songs.Item(0, song).Value
-
             Me.dgrid_Songs.ClearSelection()
             Me.dgrid_Songs.Rows(song).Selected = True
             Me.dgrid_Songs.CurrentCell = Me.dgrid_Songs.Rows.Item(song).Cells(0)
@@ -867,7 +852,6 @@ Public Class frm_ShowTime
         Me.dgrid_Sections.ClearSelection()
         Me.dgrid_Sections.Rows(selectedRowIndex).Selected = True
         Me.dgrid_Sections.CurrentCell = Me.dgrid_Sections.Rows.Item(selectedRowIndex).Cells(0)
-        Dim sectionName As Object = Me.dgrid_Sections.Item(0, selectedRowIndex).Value
         Dim sectionFile As String = Me.dgrid_Sections.Item(1, selectedRowIndex).Value
         Dim sectionRepeat As String = Me.dgrid_Sections.Item(2, selectedRowIndex).Value
         Dim sectionReverse As String = Me.dgrid_Sections.Item(4, selectedRowIndex).Value
@@ -944,12 +928,9 @@ Public Class frm_ShowTime
         Dim selectedIndex As Integer
         selectedIndex = Me.dgrid_Songs.CurrentRow.Index
 
-        Dim songsSize As Integer = Me.dgrid_Songs.Rows.Count - 1
         Dim song As Integer = selectedIndex - 1
 
         If selectedIndex > 0 Then
-            Dim songname As String = Me.dgrid_Songs.Item(0, song).Value
-
             Me.dgrid_Songs.ClearSelection()
             Me.dgrid_Songs.Rows(song).Selected = True
             Me.dgrid_Songs.CurrentCell = Me.dgrid_Songs.Rows.Item(song).Cells(0)
