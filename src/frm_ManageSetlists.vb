@@ -85,7 +85,7 @@ Public Class frm_ManageSetlists
             FileClose()
 
         Next
-        ' order by title (col 1)
+        ' order by title (col 0)
         dgrid_AllSongs.Sort(dgrid_AllSongs.Columns(0), System.ComponentModel.ListSortDirection.Ascending)
 
         'data grid ready for use
